@@ -1,0 +1,187 @@
+Imports System.Math
+Imports System.Data.SqlServerCe
+Imports System.Data.OleDb
+Imports SMSManagerDll.SMSDatabase.clsDataBase
+Public Class FrmDataBaseWizard
+
+    Private Sub ExitButton_Click(sender As Object, e As EventArgs) Handles ExitButton.Click
+        Me.Close()
+    End Sub
+
+    Private Sub ClearSelection(sender As Object, e As EventArgs)
+        GenderComboBox.Text = String.Empty
+        PathTextBox.Text = AppSettings.NewDatabaseAddress
+        StatusLabel.Text = "فایل در حال ساخت" + AppSettings.DatabaseName
+        SaveButton.Enabled = True
+    End Sub
+
+
+    Private Sub LoadMarhalah(ByVal Address As String)
+        Try
+            Dim CmdMarh As OleDbCommand, SqlPr As String
+
+            Try
+                Dim oldfilename As String = Database2.DatabasePath
+                If Address <> String.Empty Then
+                    Try
+                        Database2.SetConnectionState(ConnectionState.Closed)
+                    Catch ex As Exception
+
+                    End Try
+                    Database2.DatabasePath = Address
+                    Database2.DatabasePath = Address
+                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", Address)
+                    Database2.DbConn.ConnectionString = Database2.ConnectionString
+                End If
+
+                Database2.SetConnectionState(ConnectionState.Open)
+            Catch ex As Exception
+                MessageBox.Show(String.Format(ErrorOpeningDatabase, CaptionShowing, IIf(Address = String.Empty, Database2.DatabasePath, Address)), CaptionShowing, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Exit Sub
+            End Try
+
+            SqlPr = "Select R_Marhalah From C_Raste "
+            CmdMarh = New OleDbCommand(SqlPr, Database2.DbConn)
+            AppSettings.R_Marhalah = CShort(CmdMarh.ExecuteScalar)
+            CmdMarh.Dispose()
+
+            CmdMarh = Nothing
+
+            If Val(AppSettings.R_Marhalah) < 0 Then
+                SofoofComboBox.SelectedIndex = 0
+            Else
+                Try
+                    SofoofComboBox.SelectedIndex = Val(AppSettings.R_Marhalah)
+
+                Catch ex As Exception
+
+                End Try
+            End If
+
+            Try
+                If Address <> String.Empty Then
+
+                    Database2.SetConnectionState(ConnectionState.Closed)
+                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", AppSettings.NewDatabaseAddress)
+                    Database2.DbConn.ConnectionString = Database2.ConnectionString
+                End If
+            Catch ex As Exception
+            End Try
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+
+    Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click
+
+        Dim newDbAddress As String = PathTextBox.Text.Trim
+
+        Try
+            Dim DbFromName As String = Database2.DatabasePath
+            Try
+                If newDbAddress <> String.Empty Then
+
+                    Try
+                        Database2.SetConnectionState(ConnectionState.Closed)
+                    Catch ex As Exception
+
+                    End Try
+                    Database2.DatabasePath = newDbAddress
+                    Database2.DatabasePath = newDbAddress
+                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", newDbAddress)
+                    Database2.DbConn.ConnectionString = Database2.ConnectionString
+                End If
+
+                Database2.SetConnectionState(ConnectionState.Open)
+            Catch ex As Exception
+                MessageBox.Show(String.Format(ErrorOpeningDatabase, CaptionShowing, IIf(newDbAddress = String.Empty, Database2.DatabasePath, newDbAddress)), CaptionShowing, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Exit Sub
+            End Try
+
+            SaveButton.Enabled = True
+            SaveButton.Text = "در حال ایجاد پایگاه اطلاعاتی"
+            MainToolStrip.Refresh()
+            Me.Refresh()
+            If newDbAddress = String.Empty Then
+                MessageBox.Show(notepathdatabase, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign Or MessageBoxOptions.RtlReading)
+                FileDialog.ShowDialog()
+                Exit Sub
+            End If
+
+            Dim FileName As String = GenderComboBox.Text
+            Database2.SetTargetConnectionState(ConnectionState.Open)
+
+
+            Dim cmd As OleDbCommand = New OleDbCommand(String.Format(CopyDatabase, FileName), Database2.DbConnTarget)
+            cmd.ExecuteNonQuery()
+            cmd.Dispose()
+            cmd = Nothing
+            Dim cmd2 As New OleDbCommand(String.Format(UpdateSenter, newDbAddress), Database2.DbConnTarget)
+            cmd2.ExecuteNonQuery()
+            AppSettings.DatabaseName = FileName
+            AppSettings.NewDatabaseAddress = newDbAddress
+            Database2.DatabasePath = newDbAddress
+            SettingsProvider.GetSettings().R_Marhalah = SofoofComboBox.SelectedIndex
+            SettingsProvider.GetSettings().Save()
+            MessageBox.Show("پایگاه اطلاعاتی با موفقیت ایجاد شد.", "دستور شما انجام شد.", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign Or MessageBoxOptions.RtlReading)
+            SaveButton.Text = "ذخیره تنظیمات"
+            Me.Refresh()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+
+
+        Catch ex As Exception
+            SaveButton.Enabled = True
+            SaveButton.Text = "ذخیره تنظیمات"
+            Me.Refresh()
+            MsgBox(ex.Message)
+        End Try
+
+
+        Try
+            Dim dirinfo As System.IO.FileInfo = New System.IO.FileInfo(newDbAddress)
+            Dim sid As System.Security.Principal.SecurityIdentifier = _
+            New System.Security.Principal.SecurityIdentifier( _
+            System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
+            Dim dirsecurity As System.Security.AccessControl.FileSecurity = dirinfo.GetAccessControl
+            Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
+            Dim result As Boolean
+            dirsecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessul, result)
+            dirinfo.SetAccessControl(dirsecurity)
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub GenderComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles GenderComboBox.SelectedIndexChanged
+    End Sub
+
+    Private Sub BrowseButton_Click(sender As Object, e As EventArgs) Handles BrowseButton.Click
+        FileDialog.ShowDialog()
+        Dim FileName As String = FileDialog.FileName
+        If FileName.Trim() = String.Empty Then Exit Sub
+        PathTextBox.Text = FileName
+
+        Try
+
+            Dim DirInfo As System.IO.FileInfo = New System.IO.FileInfo(FileName)
+            Dim sid As System.Security.Principal.SecurityIdentifier = _
+            New System.Security.Principal.SecurityIdentifier( _
+            System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
+            Dim dirsecurity As System.Security.AccessControl.FileSecurity = DirInfo.GetAccessControl
+            Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
+            Dim result As Boolean
+            dirsecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessul, result)
+            DirInfo.SetAccessControl(dirsecurity)
+
+        Catch ex As Exception
+
+        End Try
+        LoadMarhalah(FileName)
+    End Sub
+
+    Private Sub CancelButton_Click(sender As Object, e As EventArgs) Handles CancelButton.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
+End Class

@@ -1,0 +1,335 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Net;
+using System.Xml;
+
+namespace SMSManager
+{
+    public partial class Functions
+    {
+        //API/DLL CALL FUNCTIONS
+        public static bool chekURL(string url)
+        {
+            #region Normalize Address
+            if ((url.ToLower().StartsWith(Constants.addressHTTP)))
+                url = url;
+            else
+                url = Constants.addressHTTP + url;
+            #endregion
+            WebRequest webRequest = null;
+            bool Result = false;
+            try
+            {
+                webRequest = WebRequest.Create(url);
+                WebProxy YourProxy = new WebProxy();
+                if (proxy.UseProxy && proxy.UseProxy == true)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    sr.ReadToEnd();
+                }
+                Result = true;
+            }
+            catch (Exception) { }
+            return Result;
+        }
+        public static bool CheckUser() //authentication
+        {
+            bool Result = false;
+            try
+            {
+                string url = Provider.b() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                WebRequest webRequest = WebRequest.Create(url);
+                WebProxy YourProxy = new WebProxy();
+                if (proxy.UseProxy && proxy.UseProxy == true)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    string res = sr.ReadToEnd();
+                    StringReader strr = new StringReader(res);
+                    DataSet ds = new DataSet();
+                    ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
+                    int code = int.Parse(ds.Tables[0].Rows[0].ItemArray[0].ToString());
+                    if (code == 104)
+                    {
+                        Result = true;
+                        User.ID = int.Parse(ds.Tables[1].Rows[0].ItemArray[0].ToString());
+                        User.Name = ds.Tables[1].Rows[0].ItemArray[1].ToString();
+                        User.Email = ds.Tables[1].Rows[0].ItemArray[3].ToString();
+                        User.Mobile = ds.Tables[1].Rows[0].ItemArray[5].ToString();
+                        User.Balance = GetBalance();
+                    }
+                    else
+                    {
+                        Result = false;
+                        try
+                        {
+                            Provider.Error = ds.Tables[0].Rows[0].ItemArray[1].ToString();
+                        }
+                        catch (Exception)
+                        {
+                            Provider.Error = "Kullanıcı bulunamadı aktif edilmedi yada bir hata oluştu.";
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Provider.Error = ex.Message;
+            }
+            return Result;
+        }
+        public static string GetUser(out int Code)
+        {
+            string res = string.Empty;
+            try
+            {
+                string url = Provider.b() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                WebRequest webRequest = WebRequest.Create(url);
+                WebProxy YourProxy = new WebProxy();
+                if (proxy.UseProxy && proxy.UseProxy == true)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    res = sr.ReadToEnd();
+                    StringReader strr = new StringReader(res);
+                    DataSet ds = new DataSet();
+                    ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
+                    int c = int.Parse(ds.Tables[0].Rows[0].ItemArray[0].ToString());
+                    if (c == 104)
+                    {
+                        User.ID = int.Parse(ds.Tables[1].Rows[0].ItemArray[0].ToString());
+                        User.Name = ds.Tables[1].Rows[0].ItemArray[1].ToString();
+                        User.Email = ds.Tables[1].Rows[0].ItemArray[3].ToString();
+                        User.Mobile = ds.Tables[1].Rows[0].ItemArray[5].ToString();
+                        User.Balance = GetBalance();
+                    }
+                    res = ds.Tables[0].Rows[0].ItemArray[1].ToString();
+                    Code = c;
+                }
+            }
+            catch (Exception ex)
+            {
+                Code = 0;
+                res = ex.Message + ex.StackTrace;
+            }
+            return res;
+        }
+        public static decimal GetBalance()
+        {
+            //Start Get Balance info
+            string url = Provider.a() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+            WebRequest webRequest = WebRequest.Create(url);
+            WebProxy YourProxy = new WebProxy();
+            if (proxy.UseProxy && proxy.UseProxy == true)
+            {
+                if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                    YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                YourProxy.Credentials = myCredentials;
+                YourProxy.BypassProxyOnLocal = true;
+                webRequest.Proxy = YourProxy;
+            }
+
+            using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+            {
+                string res = sr.ReadToEnd().Trim();
+                StringReader strr = new StringReader(res);
+                DataSet ds = new DataSet();
+                ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
+                User.Balance = Convert.ToDecimal(ds.Tables[0].Rows[0].ItemArray[2].ToString());
+            }
+            url = Provider.a() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.StateTwo;
+            webRequest = WebRequest.Create(url);
+            YourProxy = new WebProxy();
+            if (proxy.UseProxy)
+            {
+                if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                    YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                YourProxy.Credentials = myCredentials;
+                YourProxy.BypassProxyOnLocal = true;
+                webRequest.Proxy = YourProxy;
+            }
+
+            using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+            {
+                string res = sr.ReadToEnd().Trim();
+                StringReader strr = new StringReader(res);
+                DataSet ds = new DataSet();
+                ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
+                User.HangedBalance = Convert.ToDecimal(ds.Tables[0].Rows[0].ItemArray[2].ToString());
+            }
+            //End Get Balance info
+            return User.Balance;
+        }
+        public static string GetArchieve(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "")
+        {
+            string url = Provider.b() + Constants.Archieve + User.UserName + Constants.passwords + User.Password;
+            url = url + Constants.PageNumber + Page;
+            url = url + Constants.MaxRowNumber + maxperone;
+            url = url + Constants.RecevierNumber + recivername;
+            url = url + Constants.Files + msg;
+            url = url + Constants.Sendenumber + sendername;
+            url = url + Constants.Datenumber + datetime;
+            url = url + Constants.d0tmobi;
+            WebRequest webRequest = WebRequest.Create(url);
+            WebProxy YourProxy = new WebProxy();
+            if (proxy.UseProxy)
+            {
+                if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                    YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                YourProxy.Credentials = myCredentials;
+                YourProxy.BypassProxyOnLocal = true;
+                webRequest.Proxy = YourProxy;
+            }
+            using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+            {
+                string res = sr.ReadToEnd().Trim();
+                return res;
+            }
+        }
+        public static string GetArchieveLater(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "", string datetime2 = "")
+        {
+            string url = Provider.b() + Constants.GetArchieveSpeciallink + User.UserName + Constants.passwords + User.Password;
+            url = url + Constants.PageNumber + Page;
+            url = url + Constants.MaxRowNumber + maxperone;
+            url = url + Constants.RecevierNumber + recivername;
+            url = url + Constants.Files + msg;
+            url = url + Constants.Sendenumber + sendername;
+            url = url + Constants.Datenumber + datetime;
+            url = url + Constants.DateTime2 + datetime2;
+            url = url + Constants.d0tmobi;
+            WebRequest webRequest = WebRequest.Create(url);
+            WebProxy YourProxy = new WebProxy();
+            if (proxy.UseProxy)
+            {
+                if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                    YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                YourProxy.Credentials = myCredentials;
+                YourProxy.BypassProxyOnLocal = true;
+                webRequest.Proxy = YourProxy;
+            }
+            using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+            {
+                string res = sr.ReadToEnd().Trim();
+                return res;
+            }
+        }
+        public static string GetNumbers(string gsubid = "", string Page = "", string maxperone = "", string searchword = "")
+        {
+            try
+            {
+                string url = Provider.b() + Constants.GetNumbers + User.UserName + Constants.passwords + User.Password;
+                url = url + Constants.PageNumber + Page;
+                url = url + Constants.MaxRowNumber + maxperone;
+                url = url + Constants.gsub + gsubid;
+                url = url + Constants.GetNumberSearch + searchword;
+                url = url + Constants.d0tmobi;
+                WebRequest webRequest = WebRequest.Create(url);
+                WebProxy YourProxy = new WebProxy();
+                if (proxy.UseProxy)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    string res = sr.ReadToEnd().Trim();
+                    return res;
+                }
+            }
+            catch (Exception ex)
+            {
+                return string.Empty;
+            }
+        }
+        public static string PublicFunction(string url)
+        {
+            WebRequest webRequest = null;
+            WebProxy YourProxy = new WebProxy();
+            string result = string.Empty;
+            try
+            {
+                webRequest = WebRequest.Create(url);
+                if (proxy.UseProxy && proxy.UseProxy == true)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    string res = sr.ReadToEnd().Trim();
+                    return res;
+                }
+            }
+            catch (Exception ex)
+            {
+                return result;
+            }
+        }
+        public static string ChangePassword(string CurrenpPassword, string NewPassword)
+        {
+            try
+            {
+                string url = Provider.b() + Constants.ChangePassword + User.UserName + Constants.passwords + CurrenpPassword;
+                url = url + Constants.PasswordsNew + NewPassword;
+                url = url + Constants.ChangePasswordEnd;
+                WebRequest webRequest = WebRequest.Create(url);
+                WebProxy YourProxy = new WebProxy();
+                if (proxy.UseProxy)
+                {
+                    if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
+                        YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    NetworkCredential myCredentials = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
+                    YourProxy.Credentials = myCredentials;
+                    YourProxy.BypassProxyOnLocal = true;
+                    webRequest.Proxy = YourProxy;
+                }
+                using (StreamReader sr = new StreamReader(webRequest.GetResponse().GetResponseStream()))
+                {
+                    string res = sr.ReadToEnd().Trim();
+                    return res;
+                }
+            }
+            catch (Exception ex)
+            {
+                return string.Empty;
+            }
+        }
+    }
+}

@@ -1,0 +1,255 @@
+namespace SMSManager
+{
+    using System;
+    using System.IO;
+    using System.Net;
+    using System.Text;
+
+    /// <summary>
+    /// Summary description for SMS
+    /// </summary>
+    public class SMS
+    {
+        /// <summary>
+        /// Send SMS from Manger Web Method
+        /// </summary>
+        public static string Send(
+            string FromWhere, string versionDetails,
+            string Numders,
+            string SenderName,
+            string MsgText,
+            string Rmduplicated,
+            string msgDateTime = "",
+            string offset = "",
+            string zoneis = "")
+        {
+            try
+            {
+                string username = User.UserName;
+                string passwords = User.Password;
+                string sender = SenderName;
+                string messageReceived = string.Empty;
+                string xml = string.Empty;
+                string msg = MsgText;
+
+                StringBuilder sb = new StringBuilder();
+                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", string.Empty, username, passwords));
+                sb.Append(Numders);
+                sb.Append(string.Format("&MsgText={0}", msg));
+                sb.Append(string.Format("&Sender={0}", sender));
+                sb.Append(string.Format("&Rmduplicated={0}", Rmduplicated));
+                sb.Append(string.Format("&SendDateTime={0}", msgDateTime));
+                sb.Append(string.Format("&Offset={0}", offset));
+                sb.Append(string.Format("&Zoneis={0}", zoneis));
+                sb.Append(string.Format("&PIP={0}", Info.IP()));
+                sb.Append(string.Format("&WindowsVersion={0}", Info.GetWindows()));
+                sb.Append(string.Format("&FromWhere={0}", FromWhere));
+                sb.Append(string.Format("&versionDetails={0}", versionDetails));
+                sb.Append("&CodeName=iron");
+
+                // Get Provider
+                string MangerCompany = Provider.a() + Strings.SendSMSURL;
+
+                #region Send 
+                xml = sb.ToString();
+                StreamWriter stOut = null;
+
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                WebProxy myProxy = new WebProxy();
+                if (proxy.UseProxy)
+                {
+                    if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
+                        myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    myProxy.Credentials = networkCredential;
+                    myProxy.BypassProxyOnLocal = true;
+                    myRequest.Proxy = myProxy;
+                }
+
+                myRequest.Method = "POST";
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.ContentType = @"application/x-www-form-urlencoded";
+                try
+                {
+                    stOut = new StreamWriter(myRequest.GetRequestStream());
+                    stOut.Write(xml);
+                }
+                catch (Exception)
+                {
+                }
+                finally
+                {
+                    if (stOut != null)
+                        stOut.Close();
+                }
+
+                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
+                StreamReader stIn = null;
+                stIn = new StreamReader(myResponse.GetResponseStream());
+                messageReceived = stIn.ReadToEnd();
+                stIn.Close();
+
+                return messageReceived;
+
+                #endregion
+            }
+            catch (Exception)
+            {
+                return string.Empty;
+            }
+
+        }
+
+        /// <summary>
+        /// Count SMS points of the message
+        /// </summary>
+        public static string CountPoints(string Numders, string MsgText, string Rmduplicated)
+        {
+            try
+            {
+                string username = User.UserName;
+                string passwords = User.Password;
+                string messageReceived = string.Empty;
+                string xml = string.Empty;
+                string msg = MsgText;
+
+                StringBuilder sb = new StringBuilder();
+                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", string.Empty, username, passwords));
+                sb.Append(Numders);
+                sb.Append(string.Format("&MsgText={0}", msg));
+                sb.Append(string.Format("&Rmduplicated={0}", Rmduplicated));
+                sb.Append("&CodeName=iron");
+
+                // Get Provider
+                string MangerCompany = Provider.b() + Strings.CountSMSURL;
+
+                #region Send 
+                xml = sb.ToString();
+                StreamWriter stOut = null;
+
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                WebProxy myProxy = new WebProxy();
+                if (proxy.UseProxy)
+                {
+                    if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
+                        myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    myProxy.Credentials = networkCredential;
+                    myProxy.BypassProxyOnLocal = true;
+                    myRequest.Proxy = myProxy;
+                }
+
+                myRequest.Method = "POST";
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.ContentType = @"application/x-www-form-urlencoded";
+                try
+                {
+                    stOut = new StreamWriter(myRequest.GetRequestStream());
+                    stOut.Write(xml);
+                }
+                catch (Exception)
+                {
+                }
+                finally
+                {
+                    if (stOut != null)
+                        stOut.Close();
+                }
+
+                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
+                StreamReader stIn = null;
+                stIn = new StreamReader(myResponse.GetResponseStream());
+                messageReceived = stIn.ReadToEnd();
+                stIn.Close();
+
+                return messageReceived;
+
+                #endregion
+            }
+            catch (Exception)
+            {
+                return string.Empty;
+            }
+        }
+
+        /// <summary>
+        /// Send SMS from Private Web Method
+        /// </summary>
+        public static string SendPrivate(string FromWhere, string versionDetails, string XMLstring, string readfrom, string msgDateTime = "", string offset = "", string zoneis = "", string justcalc = "", string senduntilendofcharge = "")
+        {
+            try
+            {
+                string messageReceived = string.Empty;
+                string xml = string.Empty;
+
+                StringBuilder sb = new StringBuilder();
+                sb.Append(string.Format("UserName={0}&Password={1}&XMLstring={2}", string.Empty, User.UserName, User.Password));
+                sb.Append(string.Format("&XMLstring={0}", XMLstring));
+                sb.Append(string.Format("&readfrom={0}", readfrom));
+                sb.Append(string.Format("&Offset={0}", offset));
+                sb.Append(string.Format("&Zoneis={0}", zoneis));
+                sb.Append(string.Format("&justCalc={0}", justcalc));
+                sb.Append(string.Format("&senduntilendofcharge={0}", senduntilendofcharge));
+                sb.Append("&CodeName=iron");
+                sb.Append(string.Format("&PIP={0}", Info.IP()));
+                sb.Append(string.Format("&WindowsVersion={0}", Info.GetWindows()));
+                sb.Append(string.Format("&FromWhere={0}", FromWhere));
+                sb.Append(string.Format("&versionDetails={0}", versionDetails));
+
+                string MangerCompany = Provider.b() + Strings.SendSMSXmlURL;
+
+                #region Send 
+                xml = sb.ToString();
+                StreamWriter stOut = null;
+
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                WebProxy myProxy = new WebProxy();
+
+                if (proxy.UseProxy)
+                {
+                    if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
+                        myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    myProxy.Credentials = networkCredential;
+                    myProxy.BypassProxyOnLocal = true;
+                    myRequest.Proxy = myProxy;
+                }
+
+                myRequest.Method = "POST";
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.Timeout = 1800000;
+                myRequest.ContentType = "application/x-www-form-urlencoded";
+                try
+                {
+                    stOut = new StreamWriter(myRequest.GetRequestStream());
+                    stOut.Write(xml);
+                }
+                catch (Exception)
+                {
+                }
+                finally
+                {
+                    if (stOut != null)
+                        stOut.Close();
+                }
+
+                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
+                StreamReader stIn = null;
+                stIn = new StreamReader(myResponse.GetResponseStream());
+                messageReceived = stIn.ReadToEnd();
+                stIn.Close();
+
+                return messageReceived;
+
+                #endregion
+            }
+            catch (Exception)
+            {
+                return string.Empty;
+            }
+        }
+    }
+}
