@@ -46,7 +46,7 @@ namespace SMSManager
             bool Result = false;
             try
             {
-                string url = Provider.b() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -73,6 +73,7 @@ namespace SMSManager
                         User.Name = ds.Tables[1].Rows[0].ItemArray[1].ToString();
                         User.Email = ds.Tables[1].Rows[0].ItemArray[3].ToString();
                         User.Mobile = ds.Tables[1].Rows[0].ItemArray[5].ToString();
+                        Provider.IsAdmin = Convert.ToBoolean(ds.Tables[1].Rows[0].ItemArray[6].ToString());
                         User.Balance = GetBalance();
                     }
                     else
@@ -100,7 +101,7 @@ namespace SMSManager
             string res = string.Empty;
             try
             {
-                string url = Provider.b() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -126,6 +127,7 @@ namespace SMSManager
                         User.Name = ds.Tables[1].Rows[0].ItemArray[1].ToString();
                         User.Email = ds.Tables[1].Rows[0].ItemArray[3].ToString();
                         User.Mobile = ds.Tables[1].Rows[0].ItemArray[5].ToString();
+                        Provider.IsAdmin = Convert.ToBoolean(ds.Tables[1].Rows[0].ItemArray[6].ToString());
                         User.Balance = GetBalance();
                     }
                     res = ds.Tables[0].Rows[0].ItemArray[1].ToString();
@@ -142,7 +144,7 @@ namespace SMSManager
         public static decimal GetBalance()
         {
             //Start Get Balance info
-            string url = Provider.a() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+            string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
             if (proxy.UseProxy && proxy.UseProxy == true)
@@ -163,7 +165,7 @@ namespace SMSManager
                 ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
                 User.Balance = Convert.ToDecimal(ds.Tables[0].Rows[0].ItemArray[2].ToString());
             }
-            url = Provider.a() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.StateTwo;
+            url = Provider.GetSmsAPI() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.StateTwo;
             webRequest = WebRequest.Create(url);
             YourProxy = new WebProxy();
             if (proxy.UseProxy)
@@ -189,7 +191,7 @@ namespace SMSManager
         }
         public static string GetArchieve(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "")
         {
-            string url = Provider.b() + Constants.Archieve + User.UserName + Constants.passwords + User.Password;
+            string url = Provider.GetVoiceAPI() + Constants.Archieve + User.UserName + Constants.passwords + User.Password;
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
             url = url + Constants.RecevierNumber + recivername;
@@ -216,7 +218,7 @@ namespace SMSManager
         }
         public static string GetArchieveLater(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "", string datetime2 = "")
         {
-            string url = Provider.b() + Constants.GetArchieveSpeciallink + User.UserName + Constants.passwords + User.Password;
+            string url = Provider.GetVoiceAPI() + Constants.GetArchieveSpeciallink + User.UserName + Constants.passwords + User.Password;
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
             url = url + Constants.RecevierNumber + recivername;
@@ -246,7 +248,7 @@ namespace SMSManager
         {
             try
             {
-                string url = Provider.b() + Constants.GetNumbers + User.UserName + Constants.passwords + User.Password;
+                string url = Provider.GetVoiceAPI() + Constants.GetNumbers + User.UserName + Constants.passwords + User.Password;
                 url = url + Constants.PageNumber + Page;
                 url = url + Constants.MaxRowNumber + maxperone;
                 url = url + Constants.gsub + gsubid;
@@ -306,7 +308,7 @@ namespace SMSManager
         {
             try
             {
-                string url = Provider.b() + Constants.ChangePassword + User.UserName + Constants.passwords + CurrenpPassword;
+                string url = Provider.GetVoiceAPI() + Constants.ChangePassword + User.UserName + Constants.passwords + CurrenpPassword;
                 url = url + Constants.PasswordsNew + NewPassword;
                 url = url + Constants.ChangePasswordEnd;
                 WebRequest webRequest = WebRequest.Create(url);

@@ -13,7 +13,7 @@ namespace SMSManager
 
         public static string InsertMainGroup(string GroupName, string returnType)
         {
-            if (Provider.IsContinue == true && Provider.IsAdmin == false)
+            if (Provider.CanContinue == true && Provider.IsAdmin == false)
             {
                 return "فقط حسابهای مدیریتی قادر به انجام این عملیات می باشند";
             }
@@ -52,7 +52,7 @@ namespace SMSManager
 
         public static string RenameMainGroup(string GroupID, string GroupName, string returnType)
         {
-            if (Provider.IsContinue == true && Provider.IsAdmin == false)
+            if (Provider.CanContinue == true && Provider.IsAdmin == false)
             {
                 return "فقط حسابهای مدیریتی قادر به انجام این عملیات می باشند";
             }
@@ -126,7 +126,7 @@ namespace SMSManager
 
         public static string RenameSubGroup(string GroupID, string MainGroupID, string GroupName, string returnType)
         {
-            if (Provider.IsContinue == true && Provider.IsAdmin == false)
+            if (Provider.CanContinue == true && Provider.IsAdmin == false)
             {
                 return "فقط حسابهای مدیریتی قادر به انجام این عملیات می باشند";
             }

@@ -13,7 +13,7 @@ namespace SMSManager
         }
         public static string Register(string groupnum, string number)
         {
-            if (Provider.IsContinue == true && Provider.IsAdmin == false)
+            if (Provider.CanContinue == true && Provider.IsAdmin == false)
             {
                 return "فقط حسابهای مدیریتی قادر به انجام این عملیات می باشند";
             }
@@ -48,7 +48,7 @@ namespace SMSManager
         }
         public static string Cancel(string groupnum, string number)
         {
-            if (Provider.IsContinue == true && Provider.IsAdmin == false)
+            if (Provider.CanContinue == true && Provider.IsAdmin == false)
             {
                 return "فقط حسابهای مدیریتی قادر به انجام این عملیات می باشند";
             }

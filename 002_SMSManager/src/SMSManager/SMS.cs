@@ -48,7 +48,7 @@ namespace SMSManager
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
-                string MangerCompany = Provider.a() + Strings.SendSMSURL;
+                string MangerCompany = Provider.GetSmsAPI() + Strings.SendSMSURL;
 
                 #region Send 
                 xml = sb.ToString();
@@ -122,7 +122,7 @@ namespace SMSManager
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
-                string MangerCompany = Provider.b() + Strings.CountSMSURL;
+                string MangerCompany = Provider.GetVoiceAPI() + Strings.CountSMSURL;
 
                 #region Send 
                 xml = sb.ToString();
@@ -198,7 +198,7 @@ namespace SMSManager
                 sb.Append(string.Format("&FromWhere={0}", FromWhere));
                 sb.Append(string.Format("&versionDetails={0}", versionDetails));
 
-                string MangerCompany = Provider.b() + Strings.SendSMSXmlURL;
+                string MangerCompany = Provider.GetVoiceAPI() + Strings.SendSMSXmlURL;
 
                 #region Send 
                 xml = sb.ToString();

@@ -5,7 +5,6 @@ using System.Net;
 using System.Data;
 using System.Linq;
 using System.Xml;
-using SPRSenders;
 
 namespace SMSManager
 {
@@ -33,6 +32,24 @@ namespace SMSManager
         internal static bool IsCodeValid = false;
         internal static bool RequireCode = true;
         public static bool CanContinue = true;
+        /// <summary>
+        /// Whether the logged-in account is an admin account, as the panel's account record says
+        /// </summary>
+        public static bool IsAdmin = false;
+        public static bool IsTestMode = false;
+        public static bool CustomTestMode = false;
+
+        internal static string APIUri
+        {
+            get { return GetSmsAPI(); }
+        }
+
+        internal static string BaseServiceAddress
+        {
+            get { return (GetVoiceAPI() ?? string.Empty).TrimEnd('/'); }
+        }
+
+        internal const string GetBalanceLink = "GetBalance.ashx?UserName=";
 
 
         private static string _SmsAPI { set; get; }

@@ -30,7 +30,7 @@ namespace SMSManager
 
             try
             {
-                string FullRequestURL = Provider.b() + Strings.SendersURL + "?UserName=" + Escape(User.UserName) +
+                string FullRequestURL = Provider.GetVoiceAPI() + Strings.SendersURL + "?UserName=" + Escape(User.UserName) +
                     "&Password=" + Escape(User.Password) + "&switchTo=" + Escape(returnType) + Strings.GetSendersURL;
 
                 WebRequest MyRequest = WebRequest.Create(FullRequestURL);
@@ -97,7 +97,7 @@ namespace SMSManager
 
             try
             {
-                string FullRequestURL = Provider.b() + Strings.SendersURL + "?UserName=" + Escape(User.UserName) +
+                string FullRequestURL = Provider.GetVoiceAPI() + Strings.SendersURL + "?UserName=" + Escape(User.UserName) +
                     "&Password=" + Escape(User.Password) + "&switchTo=" + Escape(returnType) + Strings.GetActivatedURL;
 
                 WebRequest MyRequest = WebRequest.Create(FullRequestURL);
@@ -159,7 +159,7 @@ namespace SMSManager
         {
             string Returned = string.Empty;
 
-            if (Provider.q && !Provider.p)
+            if (Provider.RequireCode && !Provider.IsCodeValid)
             {
                 return "Not Authorized!";
             }
@@ -167,7 +167,7 @@ namespace SMSManager
             try
             {
                 // GET PARAMETERS
-                string FullRequestURL = Provider.b() + Strings.AddSenderURL + "?UserName=" + Escape(User.UserName) +
+                string FullRequestURL = Provider.GetVoiceAPI() + Strings.AddSenderURL + "?UserName=" + Escape(User.UserName) +
                     "&Password=" + Escape(User.Password) +
                     "&SenderName=" + Escape(SenderName) +
                     "&switchTo=" + Escape(returnType);
@@ -204,15 +204,15 @@ namespace SMSManager
 
             try
             {
-                if (Provider.q)
+                if (Provider.RequireCode)
                 {
-                    if (!Provider.p)
+                    if (!Provider.IsCodeValid)
                     {
                         Returned = "Not Authorized!";
                         return Returned;
                     }
 
-                    string FullRequestURL = Provider.b() + Strings.DeleteSenderURL + "?UserName=" + Escape(User.UserName) +
+                    string FullRequestURL = Provider.GetVoiceAPI() + Strings.DeleteSenderURL + "?UserName=" + Escape(User.UserName) +
                         "&Password=" + Escape(User.Password) + "&SenderId=" +
                         Escape(SenderId) + "&RID=";
 
@@ -251,15 +251,15 @@ namespace SMSManager
 
             try
             {
-                if (Provider.q)
+                if (Provider.RequireCode)
                 {
-                    if (!Provider.p)
+                    if (!Provider.IsCodeValid)
                     {
                         Returned = "Not Authorized!";
                         return Returned;
                     }
 
-                    string FullRequestURL = Provider.b() + Strings.SetDefualtSenderURL + "?UserName=" + Escape(User.UserName) +
+                    string FullRequestURL = Provider.GetVoiceAPI() + Strings.SetDefualtSenderURL + "?UserName=" + Escape(User.UserName) +
                         "&Password=" + Escape(User.Password) + "&SenderId=" +
                         Escape(SenderId) + "&RID=";
 
@@ -297,15 +297,15 @@ namespace SMSManager
             string Returned = string.Empty;
             try
             {
-                if (Provider.q)
+                if (Provider.RequireCode)
                 {
-                    if (!Provider.p)
+                    if (!Provider.IsCodeValid)
                     {
                         Returned = "Not Authorized!";
                         return Returned;
                     }
 
-                    string FullRequestURL = Provider.b() + Strings.ActivateSenderURL + "?UserName=" + Escape(User.UserName) +
+                    string FullRequestURL = Provider.GetVoiceAPI() + Strings.ActivateSenderURL + "?UserName=" + Escape(User.UserName) +
                         "&Password=" + Escape(User.Password) + "&SenderId=" +
                         Escape(SenderId) + "&Activecode=" + Escape(Activecode) +
                         "&RID=";
