@@ -8,7 +8,7 @@ Public Class FrmDataBaseWizard
         Me.Close()
     End Sub
 
-    Private Sub ClearSelection(sender As Object, e As EventArgs)
+    Private Sub ClearSelection(sender As Object, e As EventArgs) Handles MyBase.Load
         GenderComboBox.Text = String.Empty
         PathTextBox.Text = AppSettings.NewDatabaseAddress
         StatusLabel.Text = "فایل در حال ساخت" + AppSettings.DatabaseName

@@ -63,16 +63,16 @@ Public Class FrmEditNumbers
             Else
                 NowWhere += " AND NOT (tand IS  NULL)"
             End If
-            Dim strSql As String = "SELECT Number, sare_name, notic, mobile, edited,'' as NewNames, '' as NewNotic, idID FROM LanneNex where " & NowWhere & " ORDER BY INT(notic)"
+            Dim strSql As String = "SELECT Number, sare_name, notic, mobile, edited,'' as NewNames, '' as NewNotic, idID, name FROM LanneNex where " & NowWhere & " ORDER BY INT(notic)"
             Try
-                Database2.Open(ConnectionState.Open)
+                Database2.SetConnectionState(ConnectionState.Open)
             Catch ex As Exception
                 MessageBox.Show(String.Format(My.Resources.Strings.MsgNoSqlServerCenet, My.Resources.Strings.AddonSqlSrv, Database2.strConnectionServer), My.Resources.Strings.ErrConnecToSql, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Me.ButSearch.Enabled = True
                 Me.ButSearch.Text = "جستجو"
                 Exit Sub
             End Try
-            Dim da As New OleDb.OleDbDataAdapter(strSql, Database2.cn)
+            Dim da As New OleDb.OleDbDataAdapter(strSql, Database2.DbConn)
             Dim dt As New DataTable
             da.Fill(dt)
             da.Dispose()
@@ -94,7 +94,7 @@ Public Class FrmEditNumbers
         LoadData()
     End Sub
 
-    Private Sub FrmEditNumbers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmEditNumbers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormHelper.ApplyStyle(Me)
         ' LoadData runs before the classes are loaded, which works because "all classes" starts
         ' checked and the class list is not read.
@@ -107,7 +107,7 @@ Public Class FrmEditNumbers
         Try
             Me.Refresh()
             Try
-                Database2.Open(ConnectionState.Open)
+                Database2.SetConnectionState(ConnectionState.Open)
             Catch ex As Exception
                 MessageBox.Show(String.Format(My.Resources.Strings.MsgNoSqlServerCenet, My.Resources.Strings.AddonSqlSrv, Database2.strConnectionServer), My.Resources.Strings.ErrConnecToSql, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Exit Sub
@@ -132,7 +132,7 @@ Public Class FrmEditNumbers
             End Try
             Me.Refresh()
             Try
-                Database2.Open(ConnectionState.Open)
+                Database2.SetConnectionState(ConnectionState.Open)
             Catch ex As Exception
                 Exit Sub
             End Try
@@ -196,16 +196,16 @@ Public Class FrmEditNumbers
             For Each item As DataGridViewRow In Me.DataGridView1.Rows
                 ' Only rows flagged by CellEndEdit are written.
                 If Val(item.Cells(Me.ColEdited.Name).Value) = 1 Then
-                    Database2.OpenForUpdate(ConnectionState.Open)
+                    Database2.SetConnectionState(ConnectionState.Open)
                     Dim cmd As New OleDb.OleDbCommand
-                    cmd.Connection = Database2.cn
+                    cmd.Connection = Database2.DbConn
                     With cmd
                         ' OLE DB binds ? placeholders by position and ignores the names. The first
                         ' AddWithValue fills the SET value and the second fills the WHERE value,
                         ' so their order must not change.
                         .CommandText = "Update LanneNex set sare_name = ? where number = ?"
                         .Parameters.AddWithValue("sare_name", item.Cells(Me.ColMobile.Name).Value)
-                        .Parameters.AddWithValue("sare_name", item.Cells(Me.Colnumberh.Name).Value)
+                        .Parameters.AddWithValue("sare_name", item.Cells(Me.ColstName.Name).Value)
                         .ExecuteNonQuery()
                     End With
                     updated = True
@@ -235,8 +235,7 @@ Public Class FrmEditNumbers
     Private Sub BtnUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpload.Click
         Me.ProgressBar1.Visible = True
         Me.ProgressBar1.Value = 0
-        ' Math.Max keeps Maximum at zero or above when the grid is empty.
-        Me.ProgressBar1.Maximum = Math.Max(0, Me.DataGridView1.RowCount - 1)
+        Me.ProgressBar1.Maximum = Me.DataGridView1.RowCount
         ' Runs on a worker thread, so every control update inside goes through the Invoke helpers
         ' below.
         Dim NowFasel As Threading.Tasks.Task = Threading.Tasks.Task.Factory.StartNew(AddressOf GetInfoFromVZZ)

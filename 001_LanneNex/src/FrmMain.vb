@@ -22,8 +22,8 @@ Public Class FrmMain
         Dim cmd As OleDbCommand, sqlStr As String
         Try
             sqlStr = "Select LCIndex from LCIndexTbl"
-            Database2.Open(ConnectionState.Open)
-            cmd = New OleDbCommand(sqlStr, Database2.con)
+            Database2.SetConnectionState(ConnectionState.Open)
+            cmd = New OleDbCommand(sqlStr, Database2.DbConn)
             ' An empty table gives Nothing, which becomes 0; a value outside Short range throws
             ' and is swallowed below, leaving NumberOfRecords unchanged.
             Dim res As Short = cmd.ExecuteScalar
@@ -40,10 +40,10 @@ Public Class FrmMain
         objActiveMainForm.SetActiveForm(Me, BackgroundImage)
         Try
             UserNameLabel.Text = "نوع برنامه: " & AppSettings.AppVersion
-            Dim hijri As New HijriCalendar
+            Dim shamsi As New PersianCalendar
             ' The arguments are day, month, year, so the text reads year/month/day, e.g. day 5,
-            ' month 9, year 1445 gives "1445/9/5".
-            DateLabel.Text = String.Format("{2}/{1}/{0}", hijri.GetDayOfMonth(Now), hijri.GetMonth(Now), hijri.GetYear(Now))
+            ' month 9, year 1403 gives "1403/9/5".
+            DateLabel.Text = String.Format("{2}/{1}/{0}", shamsi.GetDayOfMonth(Now), shamsi.GetMonth(Now), shamsi.GetYear(Now))
             CreditsLabel.Text = String.Format("اعتبار باقیمانده: {0}", SMSManager.Functions.GetBalance.ToString)
             GetDefaultNumberOfRecords()
         Catch ex As Exception
@@ -100,8 +100,8 @@ Public Class FrmMain
     End Sub
 
     Private Sub DatabaseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DatabaseButton.Click
-        FrmDataBase.Owner = Me
-        FrmDataBase.Show()
+        FrmDataBaseWizard.Owner = Me
+        FrmDataBaseWizard.Show()
     End Sub
 
     Private Sub ProxyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxyButton.Click

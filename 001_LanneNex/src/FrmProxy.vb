@@ -54,7 +54,7 @@ Public Class FrmProxy
         Me.Close()
     End Sub
     Private Sub txtProxyPort_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtProxyPort.KeyPress
-        If e.KeyChar < "0"c OrElse e.KeyChar >= "\" Then
+        If e.KeyChar < "0"c OrElse e.KeyChar > "9"c Then
             If e.KeyChar <> Convert.ToChar(Keys.Back) _
             AndAlso e.KeyChar <> Convert.ToChar(Keys.Delete) Then
                 ' Marking the key handled stops that character from reaching the port box.
@@ -68,7 +68,7 @@ Public Class FrmProxy
         PanelProxy.Enabled = RadioProxySettings.Checked
     End Sub
 
-    Private Sub FrmProxy_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmProxy_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormHelper.ApplyFontOnForm(Me)
     End Sub
 End Class
