@@ -29,6 +29,13 @@ Partial Class FrmSpecialSMSToTeacher
         CType(Me.NumbersGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
+        'NumberColumn
+        '
+        Me.NumberColumn.CellTemplate = New LanneNex.NumericTextCell
+        Me.NumberColumn.HeaderText = "شماره همراه"
+        Me.NumberColumn.Name = "NumberColumn"
+        Me.NumberColumn.Width = 150
+        '
         'NumbersGrid
         '
         Me.NumbersGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
@@ -37,13 +44,6 @@ Partial Class FrmSpecialSMSToTeacher
         Me.NumbersGrid.Name = "NumbersGrid"
         Me.NumbersGrid.Size = New System.Drawing.Size(200, 250)
         Me.NumbersGrid.TabIndex = 1
-        '
-        'NumberColumn
-        '
-        Me.NumberColumn.CellTemplate = New LanneNex.NumericTextCell
-        Me.NumberColumn.HeaderText = "شماره همراه"
-        Me.NumberColumn.Name = "NumberColumn"
-        Me.NumberColumn.Width = 150
         '
         'NumbersLabel
         '

@@ -1,0 +1,55 @@
+Public Class EditNumbersTests
+
+    Private Shared Function OpenWindow() As FrmEditNumbers
+        NewDatabase(New Object() {"Ali", "09121111111", "Class1", "1", 1}, New Object() {"Reza", "12", "Class2", "2", 2})
+        Dim form As New FrmEditNumbers
+        form.Show()
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub OpensWithAllRowsMarksInvalidNumbersAndSearches()
+        Using form As FrmEditNumbers = OpenWindow()
+            Dim grid As DataGridView = form.DataGridView1
+            Assert.Equal(2, grid.RowCount)
+            Assert.Equal(Drawing.Color.White, grid.Rows(0).DefaultCellStyle.BackColor)
+            Assert.Equal(Drawing.Color.Red, grid.Rows(1).DefaultCellStyle.BackColor)
+            form.txtName.Text = "Class2"
+            form.ButSearch.PerformClick()
+            Assert.Equal(1, grid.RowCount)
+            Assert.Equal("Reza", grid.Rows(0).Cells(form.ColstName.Name).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheEditedMobileToThatRow()
+        Using boxes As New MessageBoxes(DialogResult.OK), form As FrmEditNumbers = OpenWindow()
+            Dim grid As DataGridView = form.DataGridView1
+            grid.CurrentCell = grid.Rows(1).Cells(form.ColMobile.Name)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "09123334444"
+            grid.EndEdit()
+            Assert.Equal(Drawing.Color.LightGreen, grid.Rows(1).DefaultCellStyle.BackColor)
+            Raise(form.PicEdit, "OnClick", EventArgs.Empty)
+            Assert.Single(boxes.Texts)
+            Assert.Equal("09123334444", QueryValue(Database2.DatabasePath, "SELECT sare_name FROM LanneNex WHERE Number = 'Reza'"))
+            Assert.Equal("09121111111", QueryValue(Database2.DatabasePath, "SELECT sare_name FROM LanneNex WHERE Number = 'Ali'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SyncCreatesGroupsAndContactsOnThePanel()
+        ConnectPanel()
+        Using boxes As New MessageBoxes(DialogResult.OK), form As FrmEditNumbers = OpenWindow()
+            form.BtnUpload.PerformClick()
+            PumpUntil(Function() boxes.Texts.Count > 0)
+            PumpUntil(Function() Not form.ProgressBar1.Visible)
+            Assert.Equal(2, form.ProgressBar1.Value)
+            Assert.Equal(form.ProgressBar1.Maximum, form.ProgressBar1.Value)
+            Dim mainGroups As String = SMSManager.Groups.GetMainGroups()
+            Assert.Contains("Class1", mainGroups)
+            Assert.Contains("Class2", mainGroups)
+            Assert.Contains("9121111111", SMSManager.Functions.GetNumbers())
+        End Using
+    End Sub
+End Class
