@@ -19,7 +19,7 @@ Public Class ProxyWindowTests
     Public Sub PortBoxTakesDigitsOnly()
         Using form As New FrmProxy
             form.Show()
-            Dim letter As New KeyPressEventArgs("a"c), digit As New KeyPressEventArgs("7"c)
+            Dim letter As New KeyPressEventArgs("A"c), digit As New KeyPressEventArgs("7"c)
             Raise(form.txtProxyPort, "OnKeyPress", letter)
             Raise(form.txtProxyPort, "OnKeyPress", digit)
             Assert.True(letter.Handled)
