@@ -1,7 +1,9 @@
 Public Class EditNumbersTests
 
     Private Shared Function OpenWindow() As FrmEditNumbers
-        NewDatabase(New Object() {"Ali", "09121111111", "Class1", "1", 1}, New Object() {"Reza", "12", "Class2", "2", 2})
+        Dim file As String = NewDatabase(New Object() {"Ali", "09121111111", "Class1", "1", 1}, New Object() {"Reza", "12", "Class2", "2", 2})
+        QueryValue(file, "INSERT INTO Sofoof (id, name) VALUES (1, 'Class1'), (2, 'Class2')")
+        QueryValue(file, "INSERT INTO Fosool (id, sofoofId, name) VALUES (11, 1, 'A'), (12, 1, 'B'), (21, 2, 'C')")
         Dim form As New FrmEditNumbers
         form.Show()
         Return form
@@ -18,6 +20,19 @@ Public Class EditNumbersTests
             form.ButSearch.PerformClick()
             Assert.Equal(1, grid.RowCount)
             Assert.Equal("Reza", grid.Rows(0).Cells(form.ColstName.Name).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadsClassesAndEachClassSectionsAndFiltersByClass()
+        Using form As FrmEditNumbers = OpenWindow()
+            Assert.Equal(2, form.CmbSofoof.Items.Count)
+            form.CmbSofoof.SelectedValue = 1L
+            Assert.Equal(New String() {"A", "B"}, form.cmbFosool.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("name"))))
+            form.chlAllSofoof.Checked = False
+            form.CmbSofoof.SelectedValue = 2L
+            form.ButSearch.PerformClick()
+            Assert.Equal("Reza", form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Single().Cells(form.ColstName.Name).Value)
         End Using
     End Sub
 
