@@ -4,79 +4,31 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Net;
 using System.Net.Security;
 using System.Net.Sockets;
 using System.Security.Authentication;
 using System.Security.Cryptography.X509Certificates;
 using System.Text;
-using System.Threading;
+using Stubs;
 
 namespace MailStub;
 
-public sealed class SmtpServer
+public sealed class SmtpServer : LoopbackServer
 {
     const string Host = "smtp.gmail.com";
-    readonly TcpListener listener;
     readonly X509Certificate2 certificate;
     readonly string user, password, mailDir;
-    Thread acceptThread;
-    volatile bool running;
 
-    /// <summary>The port it listens on (the one chosen for port 0 once started).</summary>
-    public int Port { get; private set; }
-
-    public SmtpServer(int port, X509Certificate2 certificate, string user, string password, string mailDir)
+    public SmtpServer(int port, X509Certificate2 certificate, string user, string password, string mailDir) : base(port, "smtp-accept")
     {
         this.certificate = certificate;
         this.user = user;
         this.password = password;
         this.mailDir = mailDir;
-        listener = new TcpListener(IPAddress.Loopback, port);
-        Port = port;
-    }
-
-    public void Start()
-    {
         Directory.CreateDirectory(mailDir);
-        listener.Start();
-        Port = ((IPEndPoint)listener.LocalEndpoint).Port;
-        running = true;
-        acceptThread = new Thread(AcceptLoop) { IsBackground = true, Name = "smtp-accept" };
-        acceptThread.Start();
     }
 
-    public void Stop()
-    {
-        running = false;
-        listener.Stop();
-        if (acceptThread != null) acceptThread.Join(2000);
-    }
-
-    void AcceptLoop()
-    {
-        while (running)
-        {
-            TcpClient client;
-            try { client = listener.AcceptTcpClient(); }
-            catch (SocketException) { continue; }
-            catch (ObjectDisposedException) { return; }
-            ThreadPool.QueueUserWorkItem(_ => Serve(client));
-        }
-    }
-
-    void Serve(TcpClient client)
-    {
-        using (client)
-        {
-            try
-            {
-                client.ReceiveTimeout = client.SendTimeout = 15000;
-                new Session(this, client.GetStream()).Run();
-            }
-            catch (Exception) { }   // a dropped connection or a failed handshake just ends here
-        }
-    }
+    protected override void Serve(TcpClient client) { new Session(this, client.GetStream()).Run(); }
 
     /// <summary>One connection: the state of its dialogue.</summary>
     sealed class Session

@@ -3,10 +3,9 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Net;
 using System.Net.Sockets;
 using System.Text;
-using System.Threading;
+using Stubs;
 
 namespace PanelStub;
 
@@ -92,70 +91,26 @@ public sealed class Reply
 }
 
 /// <summary>The SMS panel stand-in on 127.0.0.1; its pages are in Pages.cs.</summary>
-public sealed partial class PanelServer
+public sealed partial class PanelServer : LoopbackServer
 {
-    readonly TcpListener listener;
     readonly object gate = new object();
-    Thread acceptThread;
-    volatile bool running;
 
-    /// <summary>The port it listens on (the one chosen for port 0 once started).</summary>
-    public int Port { get; private set; }
-
-    public PanelServer(int port, string accountsFile)
+    public PanelServer(int port, string accountsFile) : base(port, "panel-accept")
     {
         LoadAccounts(accountsFile);
-        listener = new TcpListener(IPAddress.Loopback, port);
-        Port = port;
     }
 
-    public void Start()
+    protected override void Serve(TcpClient client)
     {
-        listener.Start();
-        Port = ((IPEndPoint)listener.LocalEndpoint).Port;
-        running = true;
-        acceptThread = new Thread(AcceptLoop) { IsBackground = true, Name = "panel-accept" };
-        acceptThread.Start();
-    }
-
-    public void Stop()
-    {
-        running = false;
-        listener.Stop();
-        if (acceptThread != null) acceptThread.Join(2000);
-    }
-
-    void AcceptLoop()
-    {
-        while (running)
-        {
-            TcpClient client;
-            try { client = listener.AcceptTcpClient(); }
-            catch (SocketException) { continue; }
-            catch (ObjectDisposedException) { return; }
-            ThreadPool.QueueUserWorkItem(_ => Serve(client));
-        }
-    }
-
-    void Serve(TcpClient client)
-    {
-        using (client)
-        {
-            try
-            {
-                client.ReceiveTimeout = client.SendTimeout = 15000;
-                NetworkStream stream = client.GetStream();
-                Request request = ReadRequest(stream);
-                if (request == null) return;
-                Reply reply;
-                string status = "200 OK";
-                try { lock (gate) reply = Handle(request); }
-                catch (Exception e) { status = "500 Internal Server Error"; reply = new Reply("text/plain", e.ToString()); }
-                Send(stream, status, reply);
-                client.Client.Shutdown(SocketShutdown.Send);
-            }
-            catch (Exception) { }   // a broken request or a dropped connection just ends here
-        }
+        NetworkStream stream = client.GetStream();
+        Request request = ReadRequest(stream);
+        if (request == null) return;
+        Reply reply;
+        string status = "200 OK";
+        try { lock (gate) reply = Handle(request); }
+        catch (Exception e) { status = "500 Internal Server Error"; reply = new Reply("text/plain", e.ToString()); }
+        Send(stream, status, reply);
+        client.Client.Shutdown(SocketShutdown.Send);
     }
 
     static Request ReadRequest(NetworkStream stream)
