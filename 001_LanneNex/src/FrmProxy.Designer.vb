@@ -137,7 +137,7 @@ Partial Class FrmProxy
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(84, 13)
         Me.Label2.TabIndex = 1
-        Me.Label2.Text = "Server Address"
+        Me.Label2.Text = "Port Number:"
         '
         'Label1
         '
@@ -146,7 +146,7 @@ Partial Class FrmProxy
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(83, 13)
         Me.Label1.TabIndex = 1
-        Me.Label1.Text = "Port Number:"
+        Me.Label1.Text = "Server Address"
         '
         'txtProxyPassword
         '

@@ -61,6 +61,7 @@ Partial Class FrmSpecialSMSToTeacher
         '
         'MessageTextBox
         '
+        Me.MessageTextBox.AcceptsReturn = True
         Me.MessageTextBox.Location = New System.Drawing.Point(226, 29)
         Me.MessageTextBox.Multiline = True
         Me.MessageTextBox.Name = "MessageTextBox"

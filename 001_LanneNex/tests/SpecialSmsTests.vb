@@ -36,13 +36,18 @@ Public Class SpecialSmsTests
             form.NumbersGrid.Rows.Add("123")
             form.SendButton.PerformClick()
             Assert.Equal(credit, SMSManager.Functions.GetBalance())
-            form.MessageTextBox.Text = "جلسه اولیا فردا"
+            form.MessageTextBox.Focus()
+            form.MessageTextBox.AppendText("جلسه اولیا")
+            PressKey(form.MessageTextBox, Keys.Enter)
+            Assert.Equal(credit, SMSManager.Functions.GetBalance())
+            Assert.Equal("جلسه اولیا" & Environment.NewLine, form.MessageTextBox.Text)
+            form.MessageTextBox.AppendText("فردا")
             form.SendButton.PerformClick()
             Assert.Equal(2, boxes.Texts.Count)
         End Using
         Assert.Equal(credit - 1, SMSManager.Functions.GetBalance())
         Dim archive As String = SMSManager.Functions.GetArchieve()
         Assert.Contains("9121234567", archive)
-        Assert.Contains("جلسه اولیا فردا", archive)
+        Assert.Contains("جلسه اولیا" & Environment.NewLine & "فردا", archive)
     End Sub
 End Class

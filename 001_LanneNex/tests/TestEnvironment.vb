@@ -94,6 +94,18 @@ Friend Module TestEnvironment
     Friend Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {e})
     End Sub
+
+    ''' <summary>
+    ''' Presses a key in a control as the message loop hands it on: the window's own keys (such as its
+    ''' accept button) first, then, where they leave it, the control's key down and character.
+    ''' </summary>
+    Friend Sub PressKey(ByVal target As Control, ByVal key As Keys)
+        Dim down As Message = Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        If target.PreProcessControlMessage(down) = PreProcessControlState.MessageProcessed Then Return
+        Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+        wndProc.Invoke(target, New Object() {down})
+        wndProc.Invoke(target, New Object() {Message.Create(target.Handle, &H102, New IntPtr(key), IntPtr.Zero)})
+    End Sub
 End Module
 
 ''' <summary>
