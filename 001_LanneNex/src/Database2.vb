@@ -26,10 +26,14 @@ Module Database2
     End Sub
 
     ''' <summary>
-    ''' The target connection opens on the connection string in use at that moment.
+    ''' The target connection opens on the connection string in use at that moment, every time; one
+    ''' left open on another database is closed first.
     ''' </summary>
     Public Sub SetTargetConnectionState(ByVal state As ConnectionState)
-        If DbConnTarget.State = ConnectionState.Closed Then DbConnTarget.ConnectionString = ConnectionString
+        If state = ConnectionState.Open AndAlso DbConnTarget.ConnectionString <> ConnectionString Then
+            SetState(DbConnTarget, ConnectionState.Closed)
+            DbConnTarget.ConnectionString = ConnectionString
+        End If
         SetState(DbConnTarget, state)
     End Sub
 

@@ -101,7 +101,7 @@ Public Class FrmMain
 
     Private Sub DatabaseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DatabaseButton.Click
         FrmDataBaseWizard.Owner = Me
-        FrmDataBaseWizard.Show()
+        FrmDataBaseWizard.ShowDialog()
     End Sub
 
     Private Sub ProxyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxyButton.Click

@@ -106,6 +106,31 @@ Friend Module TestEnvironment
         wndProc.Invoke(target, New Object() {down})
         wndProc.Invoke(target, New Object() {Message.Create(target.Handle, &H102, New IntPtr(key), IntPtr.Zero)})
     End Sub
+
+    ''' <summary>
+    ''' Clicks a control that opens a window of type T modally, takes the steps in that window once it
+    ''' shows, and returns how it closed; a window that the steps leave open is closed with Abort, so
+    ''' that no test hangs on it.
+    ''' </summary>
+    Friend Function ShowModal(Of T As Form)(ByVal opener As Control, ByVal steps As Action(Of T)) As DialogResult
+        Dim shown As T = Nothing
+        Using timer As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Modal)
+                                       If shown Is Nothing Then Return
+                                       timer.Stop()
+                                       Try
+                                           steps(shown)
+                                       Finally
+                                           If shown.DialogResult = DialogResult.None Then shown.DialogResult = DialogResult.Abort
+                                       End Try
+                                   End Sub
+            timer.Start()
+            Raise(opener, "OnClick", EventArgs.Empty)
+        End Using
+        Assert.NotNull(shown)
+        Return shown.DialogResult
+    End Function
 End Module
 
 ''' <summary>
