@@ -5,7 +5,7 @@ Imports System.Data.OleDb
 ''' connection. Opening a connection that is open, or closing one that is closed, does nothing.
 ''' </summary>
 Module Database2
-    Private Const JetConnectionFormat As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True"
+    Friend Const JetConnectionFormat As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True"
 
     Public DatabasePath As String = Application.StartupPath & "\LanneNex.mdb"
     Public ConnectionString As String = String.Format(JetConnectionFormat, DatabasePath)

@@ -41,7 +41,7 @@ Friend Module TestEnvironment
         Dim file As String = CreateDatabase(pupils)
         Database2.SetConnectionState(ConnectionState.Closed)
         Database2.DatabasePath = file
-        Database2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file & ";Persist Security Info=True"
+        Database2.ConnectionString = String.Format(Database2.JetConnectionFormat, file)
         Database2.DbConn.ConnectionString = Database2.ConnectionString
         Return file
     End Function
