@@ -31,9 +31,10 @@ namespace SMSManager.Tests
             Provider.SetSmsAPI(string.Empty);
             Provider.SetVoiceAPI(string.Empty);
             Provider.Error = null;
-            Provider.Domain = Local;
+            Provider.Domain = "https://" + Local;
             Provider.RequireCode = true;
             Provider.GetAPI("wrong-code");
+            Assert.Equal("https://" + Local, Provider.Domain);
             Assert.False(Provider.CanContinue);
             Assert.False(string.IsNullOrEmpty(Provider.Error));
             Assert.Equal(string.Empty, Provider.GetSmsAPI());
@@ -78,9 +79,11 @@ namespace SMSManager.Tests
             Functions.ChangePassword("not-it", "new-pass");
             Assert.True(Functions.CheckUser());
 
-            Functions.ChangePassword("old-pass", "new-pass");
+            Functions.ChangePassword("old-pass", "new&pass+#1");
             Assert.False(Functions.CheckUser());
-            User.Password = "new-pass";
+            User.Password = "new";
+            Assert.False(Functions.CheckUser());
+            User.Password = "new&pass+#1";
             Assert.True(Functions.CheckUser());
         }
 
@@ -97,7 +100,7 @@ namespace SMSManager.Tests
         {
             Connect();
             decimal before = Functions.GetBalance();
-            string text = Unique("جلسه اولیا فردا ساعت ده");
+            string text = Unique("جلسه اولیا فردا ساعت ۱۰+۲ & حضور = الزامی");
             string answer = SMS.Send("tests", "1.0", "&Numbers=09121111111,09352222222", "3000123", text, "false");
             Assert.Equal("104", Cell(answer, 0));
             Assert.Equal(before - 2, Functions.GetBalance());
@@ -209,13 +212,13 @@ namespace SMSManager.Tests
         {
             Connect();
             string sub = NewSubGroup();
-            string id = Cell(Contacts.Insert(sub, "09127777777", "مخاطبین بدون عضویت", "علی رضایی"), 2);
-            Contacts.Add("&groupId=" + sub, "09358888888,09359999999", "xml", "Sara");
+            string id = Cell(Contacts.Insert(sub, "09127777777", "مخاطبین بدون عضویت", "علی & رضا"), 2);
+            Contacts.Add(sub, "09358888888,09359999999", "xml", "Sara & Co");
 
             DataTable numbers = Read(Functions.GetNumbers(sub));
             Assert.Equal(3, numbers.Rows.Count);
-            Assert.Contains(numbers.Rows.Cast<DataRow>(), r => r[0].ToString() == "09127777777" && r[1].ToString() == "علی رضایی");
-            Assert.Equal(2, Read(Functions.GetNumbers(sub, "", "", "Sara")).Rows.Count);
+            Assert.Contains(numbers.Rows.Cast<DataRow>(), r => r[0].ToString() == "09127777777" && r[1].ToString() == "علی & رضا");
+            Assert.Equal(2, Read(Functions.GetNumbers(sub, "", "", "Sara & Co")).Rows.Count);
             Assert.Equal(1, Read(Functions.GetNumbers(sub, "2", "2")).Rows.Count);
 
             Contacts.Delete(id);
@@ -269,6 +272,9 @@ namespace SMSManager.Tests
 
             RemoteSystem.AddSender("hash", "admin", "secret", "", "client", "50002000");
             Assert.Contains(Senders.GetActivated(), s => s.SenderName == "50002000");
+
+            Provider.SetVoiceAPI("http://127.0.0.1:1/");   // the panel cannot be reached
+            Assert.NotEqual(string.Empty, RemoteSystem.Charge("hash", "admin", "secret", "", "client", "20"));
         }
 
         [Fact]

@@ -31,6 +31,7 @@ namespace SMSManager.Tests
         [InlineData("0912123", false, "0912123")]
         [InlineData("09121234567", true, "9121234567")]
         [InlineData("(0912) 123-4567", true, "9121234567")]
+        [InlineData("+98 912 123 4567", true, "989121234567")]
         public void IsTrueNumber_rejects_short_numbers_and_strips_leading_zeros(string number, bool valid, string result)
         {
             Assert.Equal(valid, Mobile.IsTrueNumber(ref number));

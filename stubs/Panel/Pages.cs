@@ -77,8 +77,10 @@ public sealed partial class PanelServer
             case "archivelater.ashx": return Archive(r, true);
             case "mygroups.ashx": return MyGroups(r);
             case "groups.ashx": return Membership(r);
-            case "index.php": return f["spAPI"].Equals("delContacts", StringComparison.OrdinalIgnoreCase) ? DeleteContacts(r) : AddContacts(r);
-            case "external.aspx": return AddContacts(r);
+            case "index.php":
+            case "external.aspx":
+                if (f["spAPI"].Equals("delContacts", StringComparison.OrdinalIgnoreCase)) return DeleteContacts(r);
+                return f["spAPI"].Equals("addContacts", StringComparison.OrdinalIgnoreCase) ? AddContacts(r) : Answer(r, BadInput, "spAPI " + Invalid);
             case "getnumbers.ashx": return Numbers(r);
             case "senders.ashx": return SenderList(r);
             case "addsender.ashx": return AddSender(r);
@@ -135,11 +137,11 @@ public sealed partial class PanelServer
         return Plain(Done + "|کلمه عبور تغییر کرد");
     }
 
-    /// <summary>SendSMS.aspx and CountSMS.aspx; the library sends the user name in Password and the password in SenderName.</summary>
+    /// <summary>SendSMS.aspx and CountSMS.aspx.</summary>
     Reply SendSms(Request r, bool countOnly)
     {
         Form f = r.Form;
-        Account a = Known(f["Password"], f["SenderName"]);
+        Account a = Known(f);
         List<string> numbers = SplitNumbers(f["Numbers"], IsTrue(f["Rmduplicated"]));
         string text = f["MsgText"];
         if (numbers.Count == 0 || text.Length == 0) return Answer(r, BadInput, "شماره یا متن پیام خالی است");
@@ -150,17 +152,17 @@ public sealed partial class PanelServer
         return Answer(r, Done, "پیام ثبت شد", s.Id, "Points", points);
     }
 
-    /// <summary>SendSMSXml.aspx: XMLstring #1 is the password, #2 the messages,
+    /// <summary>SendSMSXml.aspx: XMLstring holds the messages,
     /// &lt;Messages&gt;&lt;Message Number="0912..." Text="..." [Sender="..."] /&gt;&lt;/Messages&gt;; justCalc true/1 only counts.</summary>
     Reply SendXml(Request r)
     {
         Form f = r.Form;
-        Account a = Known(f["Password"], f.Get("XMLstring", 0));
+        Account a = Known(f);
         var messages = new List<string[]>();   // number, text, sender
         try
         {
             var doc = new XmlDocument { XmlResolver = null };
-            doc.LoadXml(f.Get("XMLstring", 1));
+            doc.LoadXml(f["XMLstring"]);
             foreach (XmlElement m in doc.GetElementsByTagName("Message"))
                 messages.Add(new[] { Normalize(m.GetAttribute("Number")), m.GetAttribute("Text"), m.GetAttribute("Sender") });
         }
@@ -208,14 +210,13 @@ public sealed partial class PanelServer
         return Rows(r, t);
     }
 
-    /// <summary>mygroups.ashx. Library quirks: RenameSubGroup sends mode=RenameMain with maingroupid;
-    /// Delete sends the main group in groupid and the sub group in maingroupid.</summary>
+    /// <summary>mygroups.ashx. Delete takes the main group in groupid, or with subgroupid that sub group of it.</summary>
     Reply MyGroups(Request r)
     {
         Form f = r.Form;
         Account a = Known(f);
         string name = f["groupname"].Trim();
-        int id = Int(f["groupid"]), main = Int(f["maingroupid"]);
+        int id = Int(f["groupid"]), main = Int(f["maingroupid"]), sub = Int(f["subgroupid"]);
         Group g;
         switch (f["mode"].ToLowerInvariant())
         {
@@ -224,7 +225,8 @@ public sealed partial class PanelServer
             case "insertsub":
                 return GroupOf(a, main, true) == null ? Answer(r, BadInput, "گروه اصلی " + NotFound) : InsertGroup(r, a, main, name);
             case "renamemain":
-                g = main == 0 ? GroupOf(a, id, true) : groups.FirstOrDefault(x => x.Owner == a && x.Id == id && x.MainId == main);
+            case "renamesub":
+                g = f["mode"].Equals("renamemain", StringComparison.OrdinalIgnoreCase) ? GroupOf(a, id, true) : groups.FirstOrDefault(x => x.Owner == a && x.Id == id && x.MainId == main);
                 if (g == null || name.Length == 0) return Answer(r, BadInput, "گروه یا نام " + Invalid);
                 g.Name = name;
                 return Answer(r, Done, "نام گروه تغییر کرد", g.Id);
@@ -238,7 +240,7 @@ public sealed partial class PanelServer
                     subs.Row(x.Id, x.MainId, x.Name, contacts.Count(c => c.Group == x));
                 return Rows(r, subs);
             case "delete":
-                g = main != 0 ? GroupOf(a, main, false) : GroupOf(a, id, true);
+                g = sub != 0 ? groups.FirstOrDefault(x => x.Owner == a && x.Id == sub && x.MainId == id) : GroupOf(a, id, true);
                 if (g == null) return Answer(r, BadInput, "گروه " + NotFound);
                 groups.RemoveAll(x => x == g || x.MainId == g.Id);
                 contacts.RemoveAll(c => !groups.Contains(c.Group));

@@ -14,7 +14,7 @@ public sealed class Form
 {
     readonly List<KeyValuePair<string, string>> items = new List<KeyValuePair<string, string>>();
 
-    /// <summary>A query string: '+' is a space, %XX escapes are decoded.</summary>
+    /// <summary>A query string or a form body: '+' is a space, %XX escapes are decoded.</summary>
     public static Form FromQuery(string query)
     {
         var form = new Form();
@@ -25,28 +25,6 @@ public sealed class Form
             string name = eq < 0 ? piece : piece.Substring(0, eq);
             string value = eq < 0 ? "" : piece.Substring(eq + 1);
             form.Add(Decode(name), Decode(value));
-        }
-        return form;
-    }
-
-    /// <summary>A form body as the library sends it, not encoded: a piece after '&amp;' starts a field only when it
-    /// begins with a plain name and '=', else it belongs to the value before (a text or XML with '&amp;').</summary>
-    public static Form FromBody(string body)
-    {
-        var form = new Form();
-        foreach (string piece in body.Split('&'))
-        {
-            int eq = piece.IndexOf('=');
-            if (eq > 0 && IsName(piece.Substring(0, eq)) || form.items.Count == 0)
-            {
-                if (piece.Length == 0) continue;
-                form.Add(eq < 0 ? piece : piece.Substring(0, eq), eq < 0 ? "" : piece.Substring(eq + 1));
-            }
-            else
-            {
-                var last = form.items[form.items.Count - 1];
-                form.items[form.items.Count - 1] = new KeyValuePair<string, string>(last.Key, last.Value + "&" + piece);
-            }
         }
         return form;
     }
@@ -67,13 +45,6 @@ public sealed class Form
     }
 
     static string Decode(string s) { return Uri.UnescapeDataString(s.Replace('+', ' ')); }
-
-    static bool IsName(string s)
-    {
-        foreach (char c in s)
-            if (!(c < 128 && (char.IsLetterOrDigit(c) || c == '_'))) return false;
-        return s.Length > 0;
-    }
 }
 
 /// <summary>A request: the page is the last path segment, whatever folders come before; the form has the
@@ -155,7 +126,7 @@ public sealed partial class PanelServer : LoopbackServer
             var body = new byte[length];
             for (int read = 0, got; read < length; read += got)
                 if ((got = stream.Read(body, read, length - read)) <= 0) return null;
-            request.Form.AddRange(Form.FromBody(Encoding.UTF8.GetString(body)));
+            request.Form.AddRange(Form.FromQuery(Encoding.UTF8.GetString(body)));
         }
         return request;
     }

@@ -21,11 +21,11 @@ namespace SMSManager
 
             try
             {
-                url = Provider.BaseServiceAddress + @"/index.php?spAPI=addContacts&username=" + User.UserName + @"&password=" + User.Password + @"&groupId=" + GroupID + @"&returnType=" + returnType + @"&numbers=" + numbers;
+                url = Provider.BaseServiceAddress + @"/index.php?spAPI=addContacts&username=" + WebUtility.UrlEncode(User.UserName) + @"&password=" + WebUtility.UrlEncode(User.Password) + @"&groupId=" + WebUtility.UrlEncode(GroupID) + @"&returnType=" + WebUtility.UrlEncode(returnType) + @"&numbers=" + WebUtility.UrlEncode(numbers);
 
                 if (name!=string.Empty)
                 {
-                    url = url + @"&name=" + name;
+                    url = url + @"&name=" + WebUtility.UrlEncode(name);
                 }
                 
                 WebRequest myRequest = WebRequest.Create(url);
@@ -50,10 +50,10 @@ namespace SMSManager
                     return text;
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                return ex.Message;
             }
-            return string.Empty; 
         }
 
         public static string Add(string GroupID, string numbers, string returnType, string name = "")
@@ -65,11 +65,11 @@ namespace SMSManager
                 string result = string.Empty;
                 string data = string.Empty;
                 StringBuilder sb = new StringBuilder();
-                sb.Append(string.Format("spAPI={0}&userName={1}&password={2}", string.Empty, UserName, Password));
-                sb.Append(GroupID);
-                sb.Append(string.Format("&Numbers={0}", numbers));
-                sb.Append(string.Format("&name={0}", name));
-                sb.Append("&returnType=" + returnType);
+                sb.Append(string.Format("spAPI={0}&userName={1}&password={2}", "addContacts", WebUtility.UrlEncode(UserName), WebUtility.UrlEncode(Password)));
+                sb.Append("&groupId=" + WebUtility.UrlEncode(GroupID));
+                sb.Append(string.Format("&Numbers={0}", WebUtility.UrlEncode(numbers)));
+                sb.Append(string.Format("&name={0}", WebUtility.UrlEncode(name)));
+                sb.Append("&returnType=" + WebUtility.UrlEncode(returnType));
                 sb.Append("&other=jadx54fd");
                 data = sb.ToString();
                 string AddresswebAPI;
@@ -94,9 +94,6 @@ namespace SMSManager
                     requestWriter = new StreamWriter(request.GetRequestStream());
                     requestWriter.Write(data);
                 }
-                catch (Exception)
-                {
-                }
                 finally
                 {
                     if (requestWriter != null)
@@ -104,16 +101,16 @@ namespace SMSManager
                         requestWriter.Close();
                     }
                 }
-                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
-                StreamReader responseReader = null;
-                responseReader = new StreamReader(response.GetResponseStream());
-                result = responseReader.ReadToEnd();
-                responseReader.Close();
+                using (HttpWebResponse response = (HttpWebResponse)request.GetResponse())
+                using (StreamReader responseReader = new StreamReader(response.GetResponseStream()))
+                {
+                    result = responseReader.ReadToEnd();
+                }
                 return result;
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
         }
 
@@ -127,8 +124,8 @@ namespace SMSManager
 
             try
             {
-                url = Provider.BaseServiceAddress + @"/index.php?spAPI=delContacts&username=" + User.UserName + @"&password=" +
-                      User.Password + @"&Id=" +ID+@"&returnType=" + returnType;
+                url = Provider.BaseServiceAddress + @"/index.php?spAPI=delContacts&username=" + WebUtility.UrlEncode(User.UserName) + @"&password=" +
+                      WebUtility.UrlEncode(User.Password) + @"&Id=" + WebUtility.UrlEncode(ID) + @"&returnType=" + WebUtility.UrlEncode(returnType);
                 
                 WebRequest myRequest = WebRequest.Create(url);
 
@@ -152,10 +149,10 @@ namespace SMSManager
                     return text;
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                return ex.Message;
             }
-            return string.Empty;
         }
     }
 }

@@ -46,7 +46,7 @@ namespace SMSManager
             bool Result = false;
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -68,13 +68,13 @@ namespace SMSManager
                     int code = int.Parse(ds.Tables[0].Rows[0].ItemArray[0].ToString());
                     if (code == 104)
                     {
-                        Result = true;
                         User.ID = int.Parse(ds.Tables[1].Rows[0].ItemArray[0].ToString());
                         User.Name = ds.Tables[1].Rows[0].ItemArray[1].ToString();
                         User.Email = ds.Tables[1].Rows[0].ItemArray[3].ToString();
                         User.Mobile = ds.Tables[1].Rows[0].ItemArray[5].ToString();
                         Provider.IsAdmin = Convert.ToBoolean(ds.Tables[1].Rows[0].ItemArray[6].ToString());
                         User.Balance = GetBalance();
+                        Result = true;
                     }
                     else
                     {
@@ -101,7 +101,7 @@ namespace SMSManager
             string res = string.Empty;
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.Authentication + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -144,7 +144,7 @@ namespace SMSManager
         public static decimal GetBalance()
         {
             //Start Get Balance info
-            string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.d0tmobi;
+            string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
             if (proxy.UseProxy && proxy.UseProxy == true)
@@ -165,7 +165,7 @@ namespace SMSManager
                 ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
                 User.Balance = Convert.ToDecimal(ds.Tables[0].Rows[0].ItemArray[2].ToString());
             }
-            url = Provider.GetSmsAPI() + Provider.GetBalanceLink + User.UserName + Constants.passwords + User.Password + Constants.StateTwo;
+            url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.StateTwo;
             webRequest = WebRequest.Create(url);
             YourProxy = new WebProxy();
             if (proxy.UseProxy)
@@ -191,13 +191,13 @@ namespace SMSManager
         }
         public static string GetArchieve(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "")
         {
-            string url = Provider.GetVoiceAPI() + Constants.Archieve + User.UserName + Constants.passwords + User.Password;
+            string url = Provider.GetVoiceAPI() + Constants.Archieve + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
-            url = url + Constants.RecevierNumber + recivername;
-            url = url + Constants.Files + msg;
-            url = url + Constants.Sendenumber + sendername;
-            url = url + Constants.Datenumber + datetime;
+            url = url + Constants.RecevierNumber + WebUtility.UrlEncode(recivername);
+            url = url + Constants.Files + WebUtility.UrlEncode(msg);
+            url = url + Constants.Sendenumber + WebUtility.UrlEncode(sendername);
+            url = url + Constants.Datenumber + WebUtility.UrlEncode(datetime);
             url = url + Constants.d0tmobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
@@ -218,14 +218,14 @@ namespace SMSManager
         }
         public static string GetArchieveLater(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "", string datetime2 = "")
         {
-            string url = Provider.GetVoiceAPI() + Constants.GetArchieveSpeciallink + User.UserName + Constants.passwords + User.Password;
+            string url = Provider.GetVoiceAPI() + Constants.GetArchieveSpeciallink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
-            url = url + Constants.RecevierNumber + recivername;
-            url = url + Constants.Files + msg;
-            url = url + Constants.Sendenumber + sendername;
-            url = url + Constants.Datenumber + datetime;
-            url = url + Constants.DateTime2 + datetime2;
+            url = url + Constants.RecevierNumber + WebUtility.UrlEncode(recivername);
+            url = url + Constants.Files + WebUtility.UrlEncode(msg);
+            url = url + Constants.Sendenumber + WebUtility.UrlEncode(sendername);
+            url = url + Constants.Datenumber + WebUtility.UrlEncode(datetime);
+            url = url + Constants.DateTime2 + WebUtility.UrlEncode(datetime2);
             url = url + Constants.d0tmobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
@@ -248,11 +248,11 @@ namespace SMSManager
         {
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.GetNumbers + User.UserName + Constants.passwords + User.Password;
+                string url = Provider.GetVoiceAPI() + Constants.GetNumbers + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
                 url = url + Constants.PageNumber + Page;
                 url = url + Constants.MaxRowNumber + maxperone;
                 url = url + Constants.gsub + gsubid;
-                url = url + Constants.GetNumberSearch + searchword;
+                url = url + Constants.GetNumberSearch + WebUtility.UrlEncode(searchword);
                 url = url + Constants.d0tmobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
@@ -273,7 +273,7 @@ namespace SMSManager
             }
             catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
         }
         public static string PublicFunction(string url)
@@ -301,15 +301,15 @@ namespace SMSManager
             }
             catch (Exception ex)
             {
-                return result;
+                return ex.Message;
             }
         }
         public static string ChangePassword(string CurrenpPassword, string NewPassword)
         {
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.ChangePassword + User.UserName + Constants.passwords + CurrenpPassword;
-                url = url + Constants.PasswordsNew + NewPassword;
+                string url = Provider.GetVoiceAPI() + Constants.ChangePassword + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(CurrenpPassword);
+                url = url + Constants.PasswordsNew + WebUtility.UrlEncode(NewPassword);
                 url = url + Constants.ChangePasswordEnd;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
@@ -330,7 +330,7 @@ namespace SMSManager
             }
             catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
         }
     }

@@ -45,7 +45,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -84,7 +84,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -119,7 +119,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -135,7 +135,7 @@ namespace SMSManager
 
             try
             {
-                string url = Provider.APIUri + "mygroups.ashx?mode=RenameMain&username=" + Encode(User.UserName) + "&password=" + Encode(User.Password) + "&groupid=" + Encode(GroupID) + "&maingroupid=" + Encode(MainGroupID) + "&groupname=" + Encode(GroupName) + "&returntype=" + Encode(returnType);
+                string url = Provider.APIUri + "mygroups.ashx?mode=RenameSub&username=" + Encode(User.UserName) + "&password=" + Encode(User.Password) + "&groupid=" + Encode(GroupID) + "&maingroupid=" + Encode(MainGroupID) + "&groupname=" + Encode(GroupName) + "&returntype=" + Encode(returnType);
                 WebRequest wreq = WebRequest.Create(url);
                 #region Proxy
                 WebProxy p = new WebProxy();
@@ -158,7 +158,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -192,7 +192,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -230,7 +230,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -248,7 +248,7 @@ namespace SMSManager
                 }
                 if (SubGroupID != string.Empty)
                 {
-                    url = url + "&maingroupid=" + Encode(SubGroupID);
+                    url = url + "&subgroupid=" + Encode(SubGroupID);
                 }
                 WebRequest wreq = WebRequest.Create(url);
                 #region Proxy
@@ -272,7 +272,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }

@@ -30,7 +30,10 @@ namespace SMSManager
                                 result = "Windows XP";
                             break;
                         case 6:
-                            result = "Windows Vista";
+                            if (Operating.Version.Minor == 0)
+                                result = "Windows Vista";
+                            else if (Operating.Version.Minor == 1)
+                                result = "Windows 7";
                             break;
                         case 7:
                             result = "Windows 7";

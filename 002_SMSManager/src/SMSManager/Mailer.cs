@@ -23,18 +23,20 @@ namespace SMSManager
             bool result = false;
             try
             {
-                MailMessage message = new MailMessage();
-                SmtpClient smtpClient = new SmtpClient("smtp.gmail.com");
-                message.From = new MailAddress(From);
-                message.To.Add(To);
-                message.Subject = Subject;
-                message.Body = Body;
-                smtpClient.Port = 587; 
-                smtpClient.Credentials = new NetworkCredential(From, Password);
-                smtpClient.EnableSsl = true;
-                message.IsBodyHtml = true;
-                smtpClient.Send(message);
-                return result = true;
+                using (MailMessage message = new MailMessage())
+                using (SmtpClient smtpClient = new SmtpClient("smtp.gmail.com"))
+                {
+                    message.From = new MailAddress(From);
+                    message.To.Add(To);
+                    message.Subject = Subject;
+                    message.Body = Body;
+                    smtpClient.Port = 587; 
+                    smtpClient.Credentials = new NetworkCredential(From, Password);
+                    smtpClient.EnableSsl = true;
+                    message.IsBodyHtml = true;
+                    smtpClient.Send(message);
+                    return result = true;
+                }
             }
             catch
             {

@@ -129,9 +129,9 @@ namespace SMSManager
                 break;
             }
 
-            if (strNumber.StartsWith("989"))
+            if (strNumber.StartsWith("9809"))
             {
-                strNumber = strNumber.Remove(3, 1);
+                strNumber = strNumber.Remove(2, 1);
             }
             if (strNumber.StartsWith("009891"))
             {

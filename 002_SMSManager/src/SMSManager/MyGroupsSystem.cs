@@ -43,7 +43,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
             return result;
         }
         public static string Cancel(string groupnum, string number)
@@ -78,7 +78,7 @@ namespace SMSManager
                     return result = reader.ReadToEnd().Trim();
                 }
             }
-            catch { }
+            catch (Exception ex) { result = ex.Message; }
             return result;
         }
     }

@@ -33,18 +33,18 @@ namespace SMSManager
                 string msg = MsgText;
 
                 StringBuilder sb = new StringBuilder();
-                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", string.Empty, username, passwords));
+                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", WebUtility.UrlEncode(username), WebUtility.UrlEncode(passwords), WebUtility.UrlEncode(sender)));
                 sb.Append(Numders);
-                sb.Append(string.Format("&MsgText={0}", msg));
-                sb.Append(string.Format("&Sender={0}", sender));
-                sb.Append(string.Format("&Rmduplicated={0}", Rmduplicated));
-                sb.Append(string.Format("&SendDateTime={0}", msgDateTime));
-                sb.Append(string.Format("&Offset={0}", offset));
-                sb.Append(string.Format("&Zoneis={0}", zoneis));
-                sb.Append(string.Format("&PIP={0}", Info.IP()));
-                sb.Append(string.Format("&WindowsVersion={0}", Info.GetWindows()));
-                sb.Append(string.Format("&FromWhere={0}", FromWhere));
-                sb.Append(string.Format("&versionDetails={0}", versionDetails));
+                sb.Append(string.Format("&MsgText={0}", WebUtility.UrlEncode(msg)));
+                sb.Append(string.Format("&Sender={0}", WebUtility.UrlEncode(sender)));
+                sb.Append(string.Format("&Rmduplicated={0}", WebUtility.UrlEncode(Rmduplicated)));
+                sb.Append(string.Format("&SendDateTime={0}", WebUtility.UrlEncode(msgDateTime)));
+                sb.Append(string.Format("&Offset={0}", WebUtility.UrlEncode(offset)));
+                sb.Append(string.Format("&Zoneis={0}", WebUtility.UrlEncode(zoneis)));
+                sb.Append(string.Format("&PIP={0}", WebUtility.UrlEncode(Info.IP())));
+                sb.Append(string.Format("&WindowsVersion={0}", WebUtility.UrlEncode(Info.GetWindows())));
+                sb.Append(string.Format("&FromWhere={0}", WebUtility.UrlEncode(FromWhere)));
+                sb.Append(string.Format("&versionDetails={0}", WebUtility.UrlEncode(versionDetails)));
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
@@ -75,28 +75,25 @@ namespace SMSManager
                     stOut = new StreamWriter(myRequest.GetRequestStream());
                     stOut.Write(xml);
                 }
-                catch (Exception)
-                {
-                }
                 finally
                 {
                     if (stOut != null)
                         stOut.Close();
                 }
 
-                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
-                StreamReader stIn = null;
-                stIn = new StreamReader(myResponse.GetResponseStream());
-                messageReceived = stIn.ReadToEnd();
-                stIn.Close();
+                using (HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse())
+                using (StreamReader stIn = new StreamReader(myResponse.GetResponseStream()))
+                {
+                    messageReceived = stIn.ReadToEnd();
+                }
 
                 return messageReceived;
 
                 #endregion
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
 
         }
@@ -115,10 +112,10 @@ namespace SMSManager
                 string msg = MsgText;
 
                 StringBuilder sb = new StringBuilder();
-                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", string.Empty, username, passwords));
+                sb.Append(string.Format("UserName={0}&Password={1}&SenderName={2}", WebUtility.UrlEncode(username), WebUtility.UrlEncode(passwords), string.Empty));
                 sb.Append(Numders);
-                sb.Append(string.Format("&MsgText={0}", msg));
-                sb.Append(string.Format("&Rmduplicated={0}", Rmduplicated));
+                sb.Append(string.Format("&MsgText={0}", WebUtility.UrlEncode(msg)));
+                sb.Append(string.Format("&Rmduplicated={0}", WebUtility.UrlEncode(Rmduplicated)));
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
@@ -149,28 +146,25 @@ namespace SMSManager
                     stOut = new StreamWriter(myRequest.GetRequestStream());
                     stOut.Write(xml);
                 }
-                catch (Exception)
-                {
-                }
                 finally
                 {
                     if (stOut != null)
                         stOut.Close();
                 }
 
-                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
-                StreamReader stIn = null;
-                stIn = new StreamReader(myResponse.GetResponseStream());
-                messageReceived = stIn.ReadToEnd();
-                stIn.Close();
+                using (HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse())
+                using (StreamReader stIn = new StreamReader(myResponse.GetResponseStream()))
+                {
+                    messageReceived = stIn.ReadToEnd();
+                }
 
                 return messageReceived;
 
                 #endregion
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
         }
 
@@ -185,18 +179,18 @@ namespace SMSManager
                 string xml = string.Empty;
 
                 StringBuilder sb = new StringBuilder();
-                sb.Append(string.Format("UserName={0}&Password={1}&XMLstring={2}", string.Empty, User.UserName, User.Password));
-                sb.Append(string.Format("&XMLstring={0}", XMLstring));
-                sb.Append(string.Format("&readfrom={0}", readfrom));
-                sb.Append(string.Format("&Offset={0}", offset));
-                sb.Append(string.Format("&Zoneis={0}", zoneis));
-                sb.Append(string.Format("&justCalc={0}", justcalc));
-                sb.Append(string.Format("&senduntilendofcharge={0}", senduntilendofcharge));
+                sb.Append(string.Format("UserName={0}&Password={1}", WebUtility.UrlEncode(User.UserName), WebUtility.UrlEncode(User.Password)));
+                sb.Append(string.Format("&XMLstring={0}", WebUtility.UrlEncode(XMLstring)));
+                sb.Append(string.Format("&readfrom={0}", WebUtility.UrlEncode(readfrom)));
+                sb.Append(string.Format("&Offset={0}", WebUtility.UrlEncode(offset)));
+                sb.Append(string.Format("&Zoneis={0}", WebUtility.UrlEncode(zoneis)));
+                sb.Append(string.Format("&justCalc={0}", WebUtility.UrlEncode(justcalc)));
+                sb.Append(string.Format("&senduntilendofcharge={0}", WebUtility.UrlEncode(senduntilendofcharge)));
                 sb.Append("&CodeName=iron");
-                sb.Append(string.Format("&PIP={0}", Info.IP()));
-                sb.Append(string.Format("&WindowsVersion={0}", Info.GetWindows()));
-                sb.Append(string.Format("&FromWhere={0}", FromWhere));
-                sb.Append(string.Format("&versionDetails={0}", versionDetails));
+                sb.Append(string.Format("&PIP={0}", WebUtility.UrlEncode(Info.IP())));
+                sb.Append(string.Format("&WindowsVersion={0}", WebUtility.UrlEncode(Info.GetWindows())));
+                sb.Append(string.Format("&FromWhere={0}", WebUtility.UrlEncode(FromWhere)));
+                sb.Append(string.Format("&versionDetails={0}", WebUtility.UrlEncode(versionDetails)));
 
                 string MangerCompany = Provider.GetVoiceAPI() + Strings.SendSMSXmlURL;
 
@@ -227,28 +221,25 @@ namespace SMSManager
                     stOut = new StreamWriter(myRequest.GetRequestStream());
                     stOut.Write(xml);
                 }
-                catch (Exception)
-                {
-                }
                 finally
                 {
                     if (stOut != null)
                         stOut.Close();
                 }
 
-                HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse();
-                StreamReader stIn = null;
-                stIn = new StreamReader(myResponse.GetResponseStream());
-                messageReceived = stIn.ReadToEnd();
-                stIn.Close();
+                using (HttpWebResponse myResponse = (HttpWebResponse)myRequest.GetResponse())
+                using (StreamReader stIn = new StreamReader(myResponse.GetResponseStream()))
+                {
+                    messageReceived = stIn.ReadToEnd();
+                }
 
                 return messageReceived;
 
                 #endregion
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return string.Empty;
+                return ex.Message;
             }
         }
     }

@@ -93,13 +93,14 @@ namespace SMSManager
             string post_request = "";
             CanContinue = true;
 
-            Domain = Domain.ToLower().Replace("http://", string.Empty);
+            string scheme = Domain.ToLower().StartsWith("https://") ? "https://" : "http://";
+            Domain = Domain.ToLower().Replace(scheme, string.Empty);
             int count = Domain.Count(c => c.ToString().Contains('.'));
             if (count < 2 && !Domain.ToLower().StartsWith("www."))
                 Domain = "www." + Domain;
 
-            if (!Domain.ToLower().StartsWith("http://"))
-                Domain = "http://" + Domain;
+            if (!Domain.ToLower().StartsWith(scheme))
+                Domain = scheme + Domain;
 
 
             if (Seccode == "YOUR_SECURITY_CODE")
@@ -150,18 +151,16 @@ namespace SMSManager
                     myWriter = new StreamWriter(request.GetRequestStream());
                     myWriter.Write(post_request_parameter);
                 }
-                catch (Exception) { }
                 finally
                 {
                     if (myWriter != null)
                         myWriter.Close();
                 }
-                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
-
-                StreamReader sr = null;
-                sr = new StreamReader(response.GetResponseStream());
-                xml_response = sr.ReadToEnd();
-                sr.Close();
+                using (HttpWebResponse response = (HttpWebResponse)request.GetResponse())
+                using (StreamReader sr = new StreamReader(response.GetResponseStream()))
+                {
+                    xml_response = sr.ReadToEnd();
+                }
 
                 StringReader stream = new StringReader(xml_response);
                 XmlReaderSettings settings = new XmlReaderSettings();
@@ -292,7 +291,7 @@ namespace SMSManager
                     return result;
                 }
             }
-            catch (Exception) { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -331,7 +330,7 @@ namespace SMSManager
                     return result;
                 }
             }
-            catch (Exception) { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -370,7 +369,7 @@ namespace SMSManager
                     return result;
                 }
             }
-            catch (Exception) { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }
@@ -409,7 +408,7 @@ namespace SMSManager
                     return result;
                 }
             }
-            catch (Exception) { }
+            catch (Exception ex) { result = ex.Message; }
 
             return result;
         }

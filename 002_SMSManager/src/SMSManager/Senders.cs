@@ -59,9 +59,9 @@ namespace SMSManager
                     {
                         if (table.TableName != "NewDataSet")
                         {
-                            try
+                            foreach (DataRow r in table.Rows)
                             {
-                                foreach (DataRow r in table.Rows)
+                                try
                                 {
                                     Sender s = new Sender(
                                         int.Parse(r.ItemArray[1].ToString()),   // ID   
@@ -73,16 +73,17 @@ namespace SMSManager
 
                                     Senders.Add(s);
                                 }
-                            }
-                            catch (Exception)
-                            {
+                                catch (Exception)
+                                {
+                                }
                             }
                         }
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Provider.Error = ex.Message;
             }
 
             return Senders;
@@ -127,9 +128,9 @@ namespace SMSManager
                     {
                         if (table.TableName != "NewDataSet")
                         {
-                            try
+                            foreach (DataRow r in table.Rows)
                             {
-                                foreach (DataRow r in table.Rows)
+                                try
                                 {
                                     Sender s = new Sender(
                                         int.Parse(r.ItemArray[1].ToString()),   // ID   
@@ -140,16 +141,17 @@ namespace SMSManager
 
                                     Senders.Add(s);
                                 }
-                            }
-                            catch (Exception)
-                            {
+                                catch (Exception)
+                                {
+                                }
                             }
                         }
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Provider.Error = ex.Message;
             }
 
             return Senders;
@@ -193,7 +195,7 @@ namespace SMSManager
                     return xmlResults;
                 }
             }
-            catch (Exception) {  }
+            catch (Exception ex) { Returned = ex.Message; }
 
             return Returned;
         }

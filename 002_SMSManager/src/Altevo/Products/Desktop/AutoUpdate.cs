@@ -18,7 +18,7 @@ namespace Altevo.Products.Desktop
 				localStringBuilder.Append("<" + "Prog_Number" + ">" + Prog_Number);
 				string str5 = localStringBuilder.ToString();
 				StreamWriter localStreamWriter = null;
-				HttpWebRequest localHttpWebRequest = (HttpWebRequest)WebRequest.Create("http://service.example/eReload5/webservice/BeAware.asmx");
+				HttpWebRequest localHttpWebRequest = (HttpWebRequest)WebRequest.Create("https://service.example/eReload5/webservice/BeAware.asmx");
 				WebProxy localWebProxy = new WebProxy();
 				if (SMSManager.proxy.UseProxy)
 				{
@@ -37,19 +37,17 @@ namespace Altevo.Products.Desktop
 					localStreamWriter = new StreamWriter(localHttpWebRequest.GetRequestStream());
 					localStreamWriter.Write(str5);
 				}
-				catch (Exception e)
-				{
-				}
 				finally
 				{
 					if (localStreamWriter != null)
 						localStreamWriter.Close();
 				}
-				HttpWebResponse localHttpWebResponse = (HttpWebResponse)localHttpWebRequest.GetResponse();
-				StreamReader localStreamReader = null;
-				localStreamReader = new StreamReader(localHttpWebResponse.GetResponseStream());
-				string str8 = localStreamReader.ReadToEnd();
-				localStreamReader.Close();
+				string str8;
+				using (HttpWebResponse localHttpWebResponse = (HttpWebResponse)localHttpWebRequest.GetResponse())
+				using (StreamReader localStreamReader = new StreamReader(localHttpWebResponse.GetResponseStream()))
+				{
+					str8 = localStreamReader.ReadToEnd();
+				}
 				StringReader localStringReader = new StringReader(str8);
 				DataSet localDataSet = new DataSet();
 				XmlReaderSettings localReaderSettings = new XmlReaderSettings();
