@@ -21,9 +21,6 @@ Public NotInheritable Class DatabaseConnector
     End Function
 
     Public Sub SetState(newState As ConnectionState)
-        ' Stores the requested state even when opening fails below, so GetState reports the
-        ' request, not Connection.State.
-        m_state = newState
         Select Case newState
             Case ConnectionState.Closed
                 If Connection.State <> ConnectionState.Closed Then
@@ -43,6 +40,8 @@ Public NotInheritable Class DatabaseConnector
                     MsgBox(ex.Message & ex.StackTrace, MsgBoxStyle.OkOnly, Nothing)
                 End Try
         End Select
+        ' GetState reports the connection's own state, so an open that failed reads as Closed.
+        m_state = Connection.State
     End Sub
 
     Public Function LoadTable(tableName As Object) As DataTable
@@ -56,6 +55,7 @@ Public NotInheritable Class DatabaseConnector
             adapter.Fill(data)
             table = data.Tables(0)
         Catch ex As Exception
+            MsgBox(ex.Message & ex.StackTrace, MsgBoxStyle.OkOnly, Nothing)
         End Try
         ' Any failure while filling leaves this Nothing, so callers must check for it.
         Return table

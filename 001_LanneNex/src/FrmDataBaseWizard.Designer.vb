@@ -152,7 +152,7 @@ Partial Class FrmDataBaseWizard
         '
         'FileDialog
         '
-        Me.FileDialog.Filter = "*.sdf|Jalsanor SMS DataBase"
+        Me.FileDialog.Filter = "Jalsanor SMS DataBase|*.sdf"
         '
         'PathErrorLabel
         '

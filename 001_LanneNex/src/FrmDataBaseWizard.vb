@@ -19,9 +19,9 @@ Public Class FrmDataBaseWizard
     Private Sub LoadMarhalah(ByVal Address As String)
         Try
             Dim CmdMarh As OleDbCommand, SqlPr As String
+            Dim oldfilename As String = Database2.DatabasePath
 
             Try
-                Dim oldfilename As String = Database2.DatabasePath
                 If Address <> String.Empty Then
                     Try
                         Database2.SetConnectionState(ConnectionState.Closed)
@@ -42,7 +42,7 @@ Public Class FrmDataBaseWizard
 
             SqlPr = "Select R_Marhalah From C_Raste "
             CmdMarh = New OleDbCommand(SqlPr, Database2.DbConn)
-            AppSettings.R_Marhalah = CShort(CmdMarh.ExecuteScalar)
+            AppSettings.R_Marhalah = CShort(Val(CmdMarh.ExecuteScalar & String.Empty))
             CmdMarh.Dispose()
 
             CmdMarh = Nothing
@@ -62,7 +62,8 @@ Public Class FrmDataBaseWizard
                 If Address <> String.Empty Then
 
                     Database2.SetConnectionState(ConnectionState.Closed)
-                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", AppSettings.NewDatabaseAddress)
+                    Database2.DatabasePath = oldfilename
+                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", oldfilename)
                     Database2.DbConn.ConnectionString = Database2.ConnectionString
                 End If
             Catch ex As Exception
@@ -140,9 +141,7 @@ Public Class FrmDataBaseWizard
 
         Try
             Dim dirinfo As System.IO.FileInfo = New System.IO.FileInfo(newDbAddress)
-            Dim sid As System.Security.Principal.SecurityIdentifier = _
-            New System.Security.Principal.SecurityIdentifier( _
-            System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
+            Dim sid As System.Security.Principal.SecurityIdentifier = System.Security.Principal.WindowsIdentity.GetCurrent().User
             Dim dirsecurity As System.Security.AccessControl.FileSecurity = dirinfo.GetAccessControl
             Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
             Dim result As Boolean
@@ -158,7 +157,7 @@ Public Class FrmDataBaseWizard
     End Sub
 
     Private Sub BrowseButton_Click(sender As Object, e As EventArgs) Handles BrowseButton.Click
-        FileDialog.ShowDialog()
+        If FileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim FileName As String = FileDialog.FileName
         If FileName.Trim() = String.Empty Then Exit Sub
         PathTextBox.Text = FileName
@@ -166,9 +165,7 @@ Public Class FrmDataBaseWizard
         Try
 
             Dim DirInfo As System.IO.FileInfo = New System.IO.FileInfo(FileName)
-            Dim sid As System.Security.Principal.SecurityIdentifier = _
-            New System.Security.Principal.SecurityIdentifier( _
-            System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
+            Dim sid As System.Security.Principal.SecurityIdentifier = System.Security.Principal.WindowsIdentity.GetCurrent().User
             Dim dirsecurity As System.Security.AccessControl.FileSecurity = DirInfo.GetAccessControl
             Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
             Dim result As Boolean

@@ -45,9 +45,9 @@ Public Class FrmEditNumbers
             End If
             If Not Me.chkAllFosool.Checked Then
                 If NowWhere = String.Empty Then
-                    NowWhere = String.Format("idID = {0}", Me.cmbFosool.SelectedValue)
+                    NowWhere = String.Format("notic = {0}", Me.cmbFosool.SelectedValue)
                 Else
-                    NowWhere = String.Format("{0} AND idID = {1}", NowWhere, Me.cmbFosool.SelectedValue)
+                    NowWhere = String.Format("{0} AND notic = {1}", NowWhere, Me.cmbFosool.SelectedValue)
                 End If
             End If
             ' The button is disabled while the query runs; every later exit path re-enables it and
@@ -134,6 +134,7 @@ Public Class FrmEditNumbers
             Try
                 Database2.SetConnectionState(ConnectionState.Open)
             Catch ex As Exception
+                MessageBox.Show(String.Format(My.Resources.Strings.MsgNoSqlServerCenet, My.Resources.Strings.AddonSqlSrv, Database2.strConnectionServer), My.Resources.Strings.ErrConnecToSql, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Exit Sub
             End Try
             With Me.cmbFosool
@@ -218,6 +219,7 @@ Public Class FrmEditNumbers
                 MessageBox.Show("با موفقیت در پایگاه داده به روز شد", "به روز رسانی", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign Or MessageBoxOptions.RtlReading)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub chkAllFosool_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAllFosool.CheckedChanged
@@ -236,9 +238,17 @@ Public Class FrmEditNumbers
         Me.ProgressBar1.Visible = True
         Me.ProgressBar1.Value = 0
         Me.ProgressBar1.Maximum = Me.DataGridView1.RowCount
+        ' The worker reads the grid's rows, so search, edit and save wait until FinishedPercent.
+        Me.GroupBox1.Enabled = False
+        Me.GroupBox2.Enabled = False
+        Me.Panel1.Enabled = False
         ' Runs on a worker thread, so every control update inside goes through the Invoke helpers
-        ' below.
+        ' below. A row that fails ends the sync, and its error is shown.
         Dim NowFasel As Threading.Tasks.Task = Threading.Tasks.Task.Factory.StartNew(AddressOf GetInfoFromVZZ)
+        NowFasel.ContinueWith(Sub(t)
+                                  FinishedPercent()
+                                  MsgBox(t.Exception.InnerException.Message, MsgBoxStyle.Critical, String.Empty)
+                              End Sub, Threading.Tasks.TaskContinuationOptions.OnlyOnFaulted)
     End Sub
     ''' <summary>
     ''' For each row with a number, this creates the main group and then the sub group, and adds the
@@ -328,6 +338,9 @@ Public Class FrmEditNumbers
         Else
             Try
                 Me.ProgressBar1.Visible = False
+                Me.GroupBox1.Enabled = True
+                Me.GroupBox2.Enabled = True
+                Me.Panel1.Enabled = True
             Catch ex As Exception : End Try
         End If
     End Sub

@@ -7,7 +7,7 @@ Public NotInheritable Class NumericColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             If value IsNot Nothing AndAlso _
-                Not value.GetType.IsAssignableFrom(GetType(LanneNex.NumericTextCell)) Then
+                Not GetType(LanneNex.NumericTextCell).IsAssignableFrom(value.GetType) Then
                 Throw New InvalidCastException _
                     ("Must be a NumericTextCell or inherited from it")
             End If

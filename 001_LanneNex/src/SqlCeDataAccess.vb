@@ -266,21 +266,21 @@ Partial Public NotInheritable Class SqlCeDataAccess
 
         Dim dv As DataView
         Dim strFilter As String = String.Empty
-        strFilter = String.Format(StringDecoder.GetString(-1265114553), keyValue)
+        strFilter = String.Format(StringDecoder.GetString(-1265114553), keyValue.Replace("'", "''"))
 
         If Not firstFilter = String.Empty And Not firstFilter = StringDecoder.GetString(-1265114525) Then
             If strFilter = String.Empty Then
-                strFilter = String.Format(StringDecoder.GetString(-1265114501), firstFilter)
+                strFilter = String.Format(StringDecoder.GetString(-1265114501), firstFilter.Replace("'", "''"))
             Else
-                strFilter = String.Format(StringDecoder.GetString(-1265115763), strFilter, firstFilter)
+                strFilter = String.Format(StringDecoder.GetString(-1265115763), strFilter, firstFilter.Replace("'", "''"))
             End If
         End If
 
         If Not secondFilter = String.Empty And Not secondFilter = StringDecoder.GetString(-1265114525) Then
             If strFilter = String.Empty Then
-                strFilter = String.Format(StringDecoder.GetString(-1265115729), secondFilter)
+                strFilter = String.Format(StringDecoder.GetString(-1265115729), secondFilter.Replace("'", "''"))
             Else
-                strFilter = String.Format(StringDecoder.GetString(-1265115724), strFilter, secondFilter)
+                strFilter = String.Format(StringDecoder.GetString(-1265115724), strFilter, secondFilter.Replace("'", "''"))
             End If
         End If
 

@@ -33,6 +33,12 @@ Public Class EditNumbersTests
             form.CmbSofoof.SelectedValue = 2L
             form.ButSearch.PerformClick()
             Assert.Equal("Reza", form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Single().Cells(form.ColstName.Name).Value)
+            QueryValue(Database2.DatabasePath, "INSERT INTO LanneNex (Number, sare_name, name, notic, idID, tand) VALUES ('Sara', '09125550000', 'Class1', '12', 1, 'x')")
+            form.CmbSofoof.SelectedValue = 1L
+            form.chkAllFosool.Checked = False
+            form.cmbFosool.SelectedValue = 12L
+            form.ButSearch.PerformClick()
+            Assert.Equal("Sara", form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Single().Cells(form.ColstName.Name).Value)
         End Using
     End Sub
 
@@ -49,6 +55,14 @@ Public Class EditNumbersTests
             Assert.Single(boxes.Texts)
             Assert.Equal("09123334444", QueryValue(Database2.DatabasePath, "SELECT sare_name FROM LanneNex WHERE Number = 'Reza'"))
             Assert.Equal("09121111111", QueryValue(Database2.DatabasePath, "SELECT sare_name FROM LanneNex WHERE Number = 'Ali'"))
+            QueryValue(Database2.DatabasePath, "DROP TABLE LanneNex")
+            grid.CurrentCell = grid.Rows(0).Cells(form.ColMobile.Name)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "09125556666"
+            grid.EndEdit()
+            Raise(form.PicEdit, "OnClick", EventArgs.Empty)
+            PumpUntil(Function() boxes.Texts.Count > 1)
+            Assert.Equal(2, boxes.Texts.Count)
         End Using
     End Sub
 
@@ -57,6 +71,9 @@ Public Class EditNumbersTests
         ConnectPanel()
         Using boxes As New MessageBoxes(DialogResult.OK), form As FrmEditNumbers = OpenWindow()
             form.BtnUpload.PerformClick()
+            form.txtName.Text = "Class2"
+            form.ButSearch.PerformClick()
+            Assert.Equal(2, form.DataGridView1.RowCount)
             PumpUntil(Function() boxes.Texts.Count > 0)
             PumpUntil(Function() Not form.ProgressBar1.Visible)
             Assert.Equal(2, form.ProgressBar1.Value)
@@ -65,6 +82,21 @@ Public Class EditNumbersTests
             Assert.Contains("Class1", mainGroups)
             Assert.Contains("Class2", mainGroups)
             Assert.Contains("9121111111", SMSManager.Functions.GetNumbers())
+            Assert.True(form.ButSearch.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SyncThatCannotReachThePanelSaysSoAndEnds()
+        ConnectPanel()
+        SMSManager.Provider.Domain = "127.0.0.1:1"
+        SMSManager.Provider.GetAPI("not the security code")
+        Using boxes As New MessageBoxes(DialogResult.OK), form As FrmEditNumbers = OpenWindow()
+            form.BtnUpload.PerformClick()
+            PumpUntil(Function() boxes.Texts.Count > 0 AndAlso Not form.ProgressBar1.Visible)
+            Assert.Single(boxes.Texts)
+            Assert.DoesNotContain("موفقیت", boxes.Texts(0))
+            Assert.False(form.ProgressBar1.Visible)
         End Using
     End Sub
 End Class
