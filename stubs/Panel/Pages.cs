@@ -217,8 +217,9 @@ public sealed partial class PanelServer
         Account a = Known(f);
         string name = f["groupname"].Trim();
         int id = Int(f["groupid"]), main = Int(f["maingroupid"]), sub = Int(f["subgroupid"]);
+        string mode = f["mode"].ToLowerInvariant();
         Group g;
-        switch (f["mode"].ToLowerInvariant())
+        switch (mode)
         {
             case "insertmain":
                 return InsertGroup(r, a, 0, name);
@@ -226,7 +227,7 @@ public sealed partial class PanelServer
                 return GroupOf(a, main, true) == null ? Answer(r, BadInput, "گروه اصلی " + NotFound) : InsertGroup(r, a, main, name);
             case "renamemain":
             case "renamesub":
-                g = f["mode"].Equals("renamemain", StringComparison.OrdinalIgnoreCase) ? GroupOf(a, id, true) : groups.FirstOrDefault(x => x.Owner == a && x.Id == id && x.MainId == main);
+                g = mode == "renamemain" ? GroupOf(a, id, true) : groups.FirstOrDefault(x => x.Owner == a && x.Id == id && x.MainId == main);
                 if (g == null || name.Length == 0) return Answer(r, BadInput, "گروه یا نام " + Invalid);
                 g.Name = name;
                 return Answer(r, Done, "نام گروه تغییر کرد", g.Id);

@@ -33,15 +33,16 @@ public sealed class Form
 
     public void AddRange(Form other) { items.AddRange(other.items); }
 
-    public string this[string name] { get { return Get(name, 0); } }
-
-    /// <summary>The index-th value (from 0) of the name, or "".</summary>
-    public string Get(string name, int index)
+    /// <summary>The first value of the name, or "".</summary>
+    public string this[string name]
     {
-        foreach (var item in items)
-            if (string.Equals(item.Key, name, StringComparison.OrdinalIgnoreCase) && index-- == 0)
-                return item.Value;
-        return "";
+        get
+        {
+            foreach (var item in items)
+                if (string.Equals(item.Key, name, StringComparison.OrdinalIgnoreCase))
+                    return item.Value;
+            return "";
+        }
     }
 
     static string Decode(string s) { return Uri.UnescapeDataString(s.Replace('+', ' ')); }
