@@ -7,24 +7,23 @@ namespace SMSManager
     {
         internal const string addressHTTP = "http://";
         internal const string Authentication = "Login.ashx?UserName=";
-        internal const string passwords = "&Password=";
-        internal const string PasswordsNew = "&NewPassword=";
-        internal const string d0tmobi = "&Source=mobi";
+        internal const string Password = "&Password=";
+        internal const string NewPassword = "&NewPassword=";
+        internal const string SourceMobi = "&Source=mobi";
         internal const string StateTwo = "&State=2";
         internal const string ChangePassword = "ChangePassword.ashx?UserName=";
-        internal const string ChangePasswordEnd = "&Source=mobi";
-        internal const string Archieve = "Archive.ashx?UserName=";
-        internal const string GetArchieveSpeciallink = "ArchiveLater.ashx?UserName=";
+        internal const string Archive = "Archive.ashx?UserName=";
+        internal const string ArchiveLater = "ArchiveLater.ashx?UserName=";
         internal const string GetNumbers = "GetNumbers.ashx?UserName=";
         internal const string PageNumber = "&Page=";
         internal const string MaxRowNumber = "&MaxRows=";
-        internal const string RecevierNumber = "&Receiver=";
-        internal const string Files = "&Message=";
-        internal const string Sendenumber = "&Sender=";
-        internal const string Datenumber = "&Date=";
-        internal const string DateTime2 = "&Date2=";
-        internal const string gsub = "&GSubId=";
-        internal const string GetNumberSearch = "&Search=";
+        internal const string Receiver = "&Receiver=";
+        internal const string Message = "&Message=";
+        internal const string Sender = "&Sender=";
+        internal const string Date = "&Date=";
+        internal const string Date2 = "&Date2=";
+        internal const string GSubId = "&GSubId=";
+        internal const string Search = "&Search=";
     }
 
     /// <summary>

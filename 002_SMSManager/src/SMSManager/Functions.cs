@@ -46,7 +46,7 @@ namespace SMSManager
             bool Result = false;
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -101,7 +101,7 @@ namespace SMSManager
             string res = string.Empty;
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
+                string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy && proxy.UseProxy == true)
@@ -144,7 +144,7 @@ namespace SMSManager
         public static decimal GetBalance()
         {
             //Start Get Balance info
-            string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.d0tmobi;
+            string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
             if (proxy.UseProxy && proxy.UseProxy == true)
@@ -165,7 +165,7 @@ namespace SMSManager
                 ds.ReadXml(XmlReader.Create(strr, new XmlReaderSettings { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null }));
                 User.Balance = Convert.ToDecimal(ds.Tables[0].Rows[0].ItemArray[2].ToString());
             }
-            url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password) + Constants.StateTwo;
+            url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.StateTwo;
             webRequest = WebRequest.Create(url);
             YourProxy = new WebProxy();
             if (proxy.UseProxy)
@@ -191,14 +191,14 @@ namespace SMSManager
         }
         public static string GetArchieve(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "")
         {
-            string url = Provider.GetVoiceAPI() + Constants.Archieve + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
+            string url = Provider.GetVoiceAPI() + Constants.Archive + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password);
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
-            url = url + Constants.RecevierNumber + WebUtility.UrlEncode(recivername);
-            url = url + Constants.Files + WebUtility.UrlEncode(msg);
-            url = url + Constants.Sendenumber + WebUtility.UrlEncode(sendername);
-            url = url + Constants.Datenumber + WebUtility.UrlEncode(datetime);
-            url = url + Constants.d0tmobi;
+            url = url + Constants.Receiver + WebUtility.UrlEncode(recivername);
+            url = url + Constants.Message + WebUtility.UrlEncode(msg);
+            url = url + Constants.Sender + WebUtility.UrlEncode(sendername);
+            url = url + Constants.Date + WebUtility.UrlEncode(datetime);
+            url = url + Constants.SourceMobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
             if (proxy.UseProxy)
@@ -218,15 +218,15 @@ namespace SMSManager
         }
         public static string GetArchieveLater(string Page = "", string maxperone = "", string recivername = "", string msg = "", string sendername = "", string datetime = "", string datetime2 = "")
         {
-            string url = Provider.GetVoiceAPI() + Constants.GetArchieveSpeciallink + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
+            string url = Provider.GetVoiceAPI() + Constants.ArchiveLater + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password);
             url = url + Constants.PageNumber + Page;
             url = url + Constants.MaxRowNumber + maxperone;
-            url = url + Constants.RecevierNumber + WebUtility.UrlEncode(recivername);
-            url = url + Constants.Files + WebUtility.UrlEncode(msg);
-            url = url + Constants.Sendenumber + WebUtility.UrlEncode(sendername);
-            url = url + Constants.Datenumber + WebUtility.UrlEncode(datetime);
-            url = url + Constants.DateTime2 + WebUtility.UrlEncode(datetime2);
-            url = url + Constants.d0tmobi;
+            url = url + Constants.Receiver + WebUtility.UrlEncode(recivername);
+            url = url + Constants.Message + WebUtility.UrlEncode(msg);
+            url = url + Constants.Sender + WebUtility.UrlEncode(sendername);
+            url = url + Constants.Date + WebUtility.UrlEncode(datetime);
+            url = url + Constants.Date2 + WebUtility.UrlEncode(datetime2);
+            url = url + Constants.SourceMobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
             if (proxy.UseProxy)
@@ -248,12 +248,12 @@ namespace SMSManager
         {
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.GetNumbers + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(User.Password);
+                string url = Provider.GetVoiceAPI() + Constants.GetNumbers + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password);
                 url = url + Constants.PageNumber + Page;
                 url = url + Constants.MaxRowNumber + maxperone;
-                url = url + Constants.gsub + gsubid;
-                url = url + Constants.GetNumberSearch + WebUtility.UrlEncode(searchword);
-                url = url + Constants.d0tmobi;
+                url = url + Constants.GSubId + gsubid;
+                url = url + Constants.Search + WebUtility.UrlEncode(searchword);
+                url = url + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy)
@@ -308,9 +308,9 @@ namespace SMSManager
         {
             try
             {
-                string url = Provider.GetVoiceAPI() + Constants.ChangePassword + WebUtility.UrlEncode(User.UserName) + Constants.passwords + WebUtility.UrlEncode(CurrenpPassword);
-                url = url + Constants.PasswordsNew + WebUtility.UrlEncode(NewPassword);
-                url = url + Constants.ChangePasswordEnd;
+                string url = Provider.GetVoiceAPI() + Constants.ChangePassword + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(CurrenpPassword);
+                url = url + Constants.NewPassword + WebUtility.UrlEncode(NewPassword);
+                url = url + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
                 if (proxy.UseProxy)
