@@ -1,15 +1,11 @@
 using System;
-using System.CodeDom;
 using System.Linq;
 using System.Net;
 using System.Text;
 using System.IO;
-using System.Net.Cache;
 
 namespace SMSManager
 {
-    using System;
-
     public class Contacts
     {
         public static string Insert(string GroupID, string numbers , string returnType, string name="")
@@ -32,7 +28,7 @@ namespace SMSManager
 
                 WebProxy myProxy = new WebProxy();
 
-                if (proxy.UseProxy == true && proxy.UseProxy == true )
+                if (proxy.UseProxy)
                 {
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy( proxy.ProxyServer , Convert.ToInt32( proxy.ProxyPort));
@@ -131,7 +127,7 @@ namespace SMSManager
 
                 WebProxy myProxy = new WebProxy();
 
-                if (proxy.UseProxy == true && proxy.UseProxy == true)
+                if (proxy.UseProxy)
                 {
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));

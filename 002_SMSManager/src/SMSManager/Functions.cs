@@ -12,9 +12,7 @@ namespace SMSManager
         public static bool chekURL(string url)
         {
             #region Normalize Address
-            if ((url.ToLower().StartsWith(Constants.addressHTTP)))
-                url = url;
-            else
+            if (!url.ToLower().StartsWith(Constants.addressHTTP))
                 url = Constants.addressHTTP + url;
             #endregion
             WebRequest webRequest = null;
@@ -23,7 +21,7 @@ namespace SMSManager
             {
                 webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
-                if (proxy.UseProxy && proxy.UseProxy == true)
+                if (proxy.UseProxy)
                 {
                     if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
                         YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
@@ -49,7 +47,7 @@ namespace SMSManager
                 string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
-                if (proxy.UseProxy && proxy.UseProxy == true)
+                if (proxy.UseProxy)
                 {
                     if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
                         YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
@@ -104,7 +102,7 @@ namespace SMSManager
                 string url = Provider.GetVoiceAPI() + Constants.Authentication + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
                 WebRequest webRequest = WebRequest.Create(url);
                 WebProxy YourProxy = new WebProxy();
-                if (proxy.UseProxy && proxy.UseProxy == true)
+                if (proxy.UseProxy)
                 {
                     if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
                         YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
@@ -147,7 +145,7 @@ namespace SMSManager
             string url = Provider.GetSmsAPI() + Provider.GetBalanceLink + WebUtility.UrlEncode(User.UserName) + Constants.Password + WebUtility.UrlEncode(User.Password) + Constants.SourceMobi;
             WebRequest webRequest = WebRequest.Create(url);
             WebProxy YourProxy = new WebProxy();
-            if (proxy.UseProxy && proxy.UseProxy == true)
+            if (proxy.UseProxy)
             {
                 if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
                     YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
@@ -284,7 +282,7 @@ namespace SMSManager
             try
             {
                 webRequest = WebRequest.Create(url);
-                if (proxy.UseProxy && proxy.UseProxy == true)
+                if (proxy.UseProxy)
                 {
                     if ((proxy.ProxyServer != string.Empty) && (proxy.ProxyPort != string.Empty))
                         YourProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));

@@ -61,7 +61,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     myRequest.Proxy = myProxy;
@@ -132,7 +132,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     myRequest.Proxy = myProxy;
@@ -206,7 +206,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     myRequest.Proxy = myProxy;

@@ -275,9 +275,8 @@ namespace SMSManager
 
                 if (proxy.UseProxy)
                 {
-                    if (proxy.UseProxy)
-                        if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
-                            p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
+                        p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
                     NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     p.Credentials = networkCredential;
@@ -314,9 +313,8 @@ namespace SMSManager
 
                 if (proxy.UseProxy)
                 {
-                    if (proxy.UseProxy)
-                        if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
-                            p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
+                        p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
                     NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     p.Credentials = networkCredential;
@@ -353,9 +351,8 @@ namespace SMSManager
 
                 if (proxy.UseProxy)
                 {
-                    if (proxy.UseProxy)
-                        if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
-                            p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
+                        p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
                     NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     p.Credentials = networkCredential;
@@ -392,9 +389,8 @@ namespace SMSManager
 
                 if (proxy.UseProxy)
                 {
-                    if (proxy.UseProxy)
-                        if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
-                            p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
+                    if (proxy.ProxyServer != "" && proxy.ProxyPort != "")
+                        p = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
                     NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     p.Credentials = networkCredential;

@@ -42,7 +42,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     MyRequest.Proxy = myProxy;
@@ -109,7 +109,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     MyRequest.Proxy = myProxy;
@@ -182,7 +182,7 @@ namespace SMSManager
                     if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                         myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                    NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                     myProxy.Credentials = networkCredential;
                     myProxy.BypassProxyOnLocal = true;
                     MyRequest.Proxy = myProxy;
@@ -190,9 +190,7 @@ namespace SMSManager
 
                 using (var sr = new StreamReader(MyRequest.GetResponse().GetResponseStream()))
                 {
-                    var streamString = sr.ReadToEnd().Trim();
-                    var xmlResults = streamString;
-                    return xmlResults;
+                    return sr.ReadToEnd().Trim();
                 }
             }
             catch (Exception ex) { Returned = ex.Message; }
@@ -226,7 +224,7 @@ namespace SMSManager
                         if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                             myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                         myProxy.Credentials = networkCredential;
                         myProxy.BypassProxyOnLocal = true;
                         MyRequest.Proxy = myProxy;
@@ -273,7 +271,7 @@ namespace SMSManager
                         if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                             myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                         myProxy.Credentials = networkCredential;
                         myProxy.BypassProxyOnLocal = true;
                         MyRequest.Proxy = myProxy;
@@ -320,7 +318,7 @@ namespace SMSManager
                         if (proxy.ProxyServer != string.Empty && proxy.ProxyPort != string.Empty)
                             myProxy = new WebProxy(proxy.ProxyServer, Convert.ToInt32(proxy.ProxyPort));
 
-                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword); ;
+                        NetworkCredential networkCredential = new NetworkCredential(proxy.ProxyUser, proxy.ProxyPassword);
                         myProxy.Credentials = networkCredential;
                         myProxy.BypassProxyOnLocal = true;
                         MyRequest.Proxy = myProxy;
