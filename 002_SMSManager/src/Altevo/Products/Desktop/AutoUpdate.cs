@@ -9,14 +9,14 @@ namespace Altevo.Products.Desktop
 	{
 		public static string CheckUpdate (string Prog_Number, string CurrentVersion, out int DownloadType, out string notes)
 		{
-			string str1 = string.Empty;
-			string str2 = string.Empty;
+			string url = string.Empty;
+			string updateNotes = string.Empty;
 			try {
-				str1 = StringTable.Get(343569629);
+				url = StringTable.Get(343569629);
 				System.Text.StringBuilder localStringBuilder = new System.Text.StringBuilder();
-				localStringBuilder.Append(StringTable.Get(343568894) + str1);
-				localStringBuilder.Append("<" + "Prog_Number" + ">" + Prog_Number);
-				string str5 = localStringBuilder.ToString();
+				localStringBuilder.Append(StringTable.Get(343568894) + url);
+				localStringBuilder.Append("<Prog_Number>" + Prog_Number);
+				string requestBody = localStringBuilder.ToString();
 				StreamWriter localStreamWriter = null;
 				HttpWebRequest localHttpWebRequest = (HttpWebRequest)WebRequest.Create("https://service.example/eReload5/webservice/BeAware.asmx");
 				WebProxy localWebProxy = new WebProxy();
@@ -30,25 +30,25 @@ namespace Altevo.Products.Desktop
 					localHttpWebRequest.Proxy = localWebProxy;
 				}
 				localHttpWebRequest.Method = "POST";
-				localHttpWebRequest.ContentLength = System.Text.Encoding.UTF8.GetByteCount(str5);
+				localHttpWebRequest.ContentLength = System.Text.Encoding.UTF8.GetByteCount(requestBody);
 				localHttpWebRequest.ContentType = "application/x-www-form-urlencoded";
 				try
 				{
 					localStreamWriter = new StreamWriter(localHttpWebRequest.GetRequestStream());
-					localStreamWriter.Write(str5);
+					localStreamWriter.Write(requestBody);
 				}
 				finally
 				{
 					if (localStreamWriter != null)
 						localStreamWriter.Close();
 				}
-				string str8;
+				string response;
 				using (HttpWebResponse localHttpWebResponse = (HttpWebResponse)localHttpWebRequest.GetResponse())
 				using (StreamReader localStreamReader = new StreamReader(localHttpWebResponse.GetResponseStream()))
 				{
-					str8 = localStreamReader.ReadToEnd();
+					response = localStreamReader.ReadToEnd();
 				}
-				StringReader localStringReader = new StringReader(str8);
+				StringReader localStringReader = new StringReader(response);
 				DataSet localDataSet = new DataSet();
 				XmlReaderSettings localReaderSettings = new XmlReaderSettings();
 				localReaderSettings.DtdProcessing = DtdProcessing.Prohibit;
@@ -56,22 +56,22 @@ namespace Altevo.Products.Desktop
 				localDataSet.ReadXml(XmlReader.Create(localStringReader, localReaderSettings));
 				if (localDataSet.Tables.Count > 0)
 				{
-					string str9 = localDataSet.Tables[0].Rows[0].ItemArray[3].ToString();
-					if (str9 != CurrentVersion)
+					string latestVersion = localDataSet.Tables[0].Rows[0].ItemArray[3].ToString();
+					if (latestVersion != CurrentVersion)
 					{
 						DownloadType = int.Parse(localDataSet.Tables[0].Rows[0].ItemArray[7].ToString());
-						str1 = localDataSet.Tables[0].Rows[0].ItemArray[4].ToString();
-						str2 = localDataSet.Tables[0].Rows[0].ItemArray[8].ToString();
+						url = localDataSet.Tables[0].Rows[0].ItemArray[4].ToString();
+						updateNotes = localDataSet.Tables[0].Rows[0].ItemArray[8].ToString();
 					}
 					else
 					{
 						DownloadType = 0;
-						str1 = string.Empty;
+						url = string.Empty;
 					}
 				}
 				else {
 					DownloadType = 0;
-					str1 = string.Empty;
+					url = string.Empty;
 				}
 			}
 			catch (Exception)
@@ -80,8 +80,8 @@ namespace Altevo.Products.Desktop
 				notes = string.Empty;
 				return string.Empty;
 			}
-			notes = str2;
-			return str1;
+			notes = updateNotes;
+			return url;
 		}
 	}
 }
