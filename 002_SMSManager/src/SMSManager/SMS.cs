@@ -29,7 +29,7 @@ namespace SMSManager
                 string passwords = User.Password;
                 string sender = SenderName;
                 string messageReceived = string.Empty;
-                string xml = string.Empty;
+                string data = string.Empty;
                 string msg = MsgText;
 
                 StringBuilder sb = new StringBuilder();
@@ -48,13 +48,13 @@ namespace SMSManager
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
-                string MangerCompany = Provider.GetSmsAPI() + Strings.SendSMSURL;
+                string url = Provider.GetSmsAPI() + Strings.SendSMSURL;
 
                 #region Send 
-                xml = sb.ToString();
+                data = sb.ToString();
                 StreamWriter stOut = null;
 
-                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(url);
                 WebProxy myProxy = new WebProxy();
                 if (proxy.UseProxy)
                 {
@@ -68,12 +68,12 @@ namespace SMSManager
                 }
 
                 myRequest.Method = "POST";
-                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(data);
                 myRequest.ContentType = @"application/x-www-form-urlencoded";
                 try
                 {
                     stOut = new StreamWriter(myRequest.GetRequestStream());
-                    stOut.Write(xml);
+                    stOut.Write(data);
                 }
                 finally
                 {
@@ -108,7 +108,7 @@ namespace SMSManager
                 string username = User.UserName;
                 string passwords = User.Password;
                 string messageReceived = string.Empty;
-                string xml = string.Empty;
+                string data = string.Empty;
                 string msg = MsgText;
 
                 StringBuilder sb = new StringBuilder();
@@ -119,13 +119,13 @@ namespace SMSManager
                 sb.Append("&CodeName=iron");
 
                 // Get Provider
-                string MangerCompany = Provider.GetVoiceAPI() + Strings.CountSMSURL;
+                string url = Provider.GetVoiceAPI() + Strings.CountSMSURL;
 
                 #region Send 
-                xml = sb.ToString();
+                data = sb.ToString();
                 StreamWriter stOut = null;
 
-                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(url);
                 WebProxy myProxy = new WebProxy();
                 if (proxy.UseProxy)
                 {
@@ -139,12 +139,12 @@ namespace SMSManager
                 }
 
                 myRequest.Method = "POST";
-                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(data);
                 myRequest.ContentType = @"application/x-www-form-urlencoded";
                 try
                 {
                     stOut = new StreamWriter(myRequest.GetRequestStream());
-                    stOut.Write(xml);
+                    stOut.Write(data);
                 }
                 finally
                 {
@@ -176,7 +176,7 @@ namespace SMSManager
             try
             {
                 string messageReceived = string.Empty;
-                string xml = string.Empty;
+                string data = string.Empty;
 
                 StringBuilder sb = new StringBuilder();
                 sb.Append(string.Format("UserName={0}&Password={1}", WebUtility.UrlEncode(User.UserName), WebUtility.UrlEncode(User.Password)));
@@ -192,13 +192,13 @@ namespace SMSManager
                 sb.Append(string.Format("&FromWhere={0}", WebUtility.UrlEncode(FromWhere)));
                 sb.Append(string.Format("&versionDetails={0}", WebUtility.UrlEncode(versionDetails)));
 
-                string MangerCompany = Provider.GetVoiceAPI() + Strings.SendSMSXmlURL;
+                string url = Provider.GetVoiceAPI() + Strings.SendSMSXmlURL;
 
                 #region Send 
-                xml = sb.ToString();
+                data = sb.ToString();
                 StreamWriter stOut = null;
 
-                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(MangerCompany);
+                HttpWebRequest myRequest = (HttpWebRequest)WebRequest.Create(url);
                 WebProxy myProxy = new WebProxy();
 
                 if (proxy.UseProxy)
@@ -213,13 +213,13 @@ namespace SMSManager
                 }
 
                 myRequest.Method = "POST";
-                myRequest.ContentLength = Encoding.UTF8.GetByteCount(xml);
+                myRequest.ContentLength = Encoding.UTF8.GetByteCount(data);
                 myRequest.Timeout = 1800000;
                 myRequest.ContentType = "application/x-www-form-urlencoded";
                 try
                 {
                     stOut = new StreamWriter(myRequest.GetRequestStream());
-                    stOut.Write(xml);
+                    stOut.Write(data);
                 }
                 finally
                 {
