@@ -11,8 +11,7 @@ namespace SMSManager
         {
             string result = string.Empty;
             OperatingSystem Operating = Environment.OSVersion;
-            PlatformID OSPlatforme = Operating.Platform;
-            switch (OSPlatforme)
+            switch (Operating.Platform)
             {
                 case PlatformID.Win32NT:
                     switch (Operating.Version.Major)
@@ -70,8 +69,7 @@ namespace SMSManager
             try
             {
                 IPAddress[] addresses = Dns.GetHostAddresses(Dns.GetHostName());
-                string _IP = "IP: " + addresses[addresses.Length - 2].ToString();
-                return _IP;
+                return "IP: " + addresses[addresses.Length - 2].ToString();
             }
             catch { }
             return string.Empty;
