@@ -18,14 +18,14 @@ Public Class FrmEditNumbers
     ''' </summary>
     Public Sub LoadData()
         Try
-            Dim NowWhere As String = String.Empty
+            Dim whereClause As String = String.Empty
             If Me.txtName.Text.Trim <> String.Empty Then
-                NowWhere = String.Format(" name LIKE '%{0}%'", Me.txtName.Text.Trim.Replace("'", "''"))
+                whereClause = String.Format(" name LIKE '%{0}%'", Me.txtName.Text.Trim.Replace("'", "''"))
             End If
-            If Me.txtNumber.Text.Trim <> String.Empty AndAlso NowWhere = String.Empty Then
-                NowWhere = String.Format("notic LIKE '%{0}%'", Me.txtNumber.Text.Trim.Replace("'", "''"))
-            ElseIf Me.txtNumber.Text.Trim <> String.Empty AndAlso NowWhere <> String.Empty Then
-                NowWhere += String.Format(" AND notic LIKE '%{0}%'", Me.txtNumber.Text.Trim.Replace("'", "''"))
+            If Me.txtNumber.Text.Trim <> String.Empty AndAlso whereClause = String.Empty Then
+                whereClause = String.Format("notic LIKE '%{0}%'", Me.txtNumber.Text.Trim.Replace("'", "''"))
+            ElseIf Me.txtNumber.Text.Trim <> String.Empty AndAlso whereClause <> String.Empty Then
+                whereClause += String.Format(" AND notic LIKE '%{0}%'", Me.txtNumber.Text.Trim.Replace("'", "''"))
             End If
             If Not Me.chlAllSofoof.Checked Then
                 ' With no class selected SelectedValue is Nothing, which converts to 0 and
@@ -37,17 +37,17 @@ Public Class FrmEditNumbers
                     Me.Refresh()
                     Exit Sub
                 End If
-                If NowWhere = String.Empty Then
-                    NowWhere = " idID = " & idID
+                If whereClause = String.Empty Then
+                    whereClause = " idID = " & idID
                 Else
-                    NowWhere = String.Format("{0} AND idID = {1}", NowWhere, idID)
+                    whereClause = String.Format("{0} AND idID = {1}", whereClause, idID)
                 End If
             End If
             If Not Me.chkAllFosool.Checked Then
-                If NowWhere = String.Empty Then
-                    NowWhere = String.Format("notic = {0}", Me.cmbFosool.SelectedValue)
+                If whereClause = String.Empty Then
+                    whereClause = String.Format("notic = {0}", Me.cmbFosool.SelectedValue)
                 Else
-                    NowWhere = String.Format("{0} AND notic = {1}", NowWhere, Me.cmbFosool.SelectedValue)
+                    whereClause = String.Format("{0} AND notic = {1}", whereClause, Me.cmbFosool.SelectedValue)
                 End If
             End If
             ' The button is disabled while the query runs; every later exit path re-enables it and
@@ -58,12 +58,12 @@ Public Class FrmEditNumbers
             Me.Refresh()
             ' "1=1" keeps the WHERE clause valid when no filter is set. The tand condition is
             ' added only when at least one filter is present.
-            If NowWhere = String.Empty Then
-                NowWhere = "1=1"
+            If whereClause = String.Empty Then
+                whereClause = "1=1"
             Else
-                NowWhere += " AND NOT (tand IS  NULL)"
+                whereClause += " AND NOT (tand IS  NULL)"
             End If
-            Dim strSql As String = "SELECT Number, sare_name, notic, mobile, edited,'' as NewNames, '' as NewNotic, idID, name FROM LanneNex where " & NowWhere & " ORDER BY INT(notic)"
+            Dim strSql As String = "SELECT Number, sare_name, notic, mobile, edited,'' as NewNames, '' as NewNotic, idID, name FROM LanneNex where " & whereClause & " ORDER BY INT(notic)"
             Try
                 Database2.SetConnectionState(ConnectionState.Open)
             Catch ex As Exception
@@ -76,7 +76,6 @@ Public Class FrmEditNumbers
             Dim dt As New DataTable
             da.Fill(dt)
             da.Dispose()
-            da = Nothing
             Me.ButSearch.Text = "جستجو"
             Me.ButSearch.Enabled = True
             ' Columns are bound by DataPropertyName only. ColEdited has none, so its edit flags
@@ -90,7 +89,7 @@ Public Class FrmEditNumbers
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub LoadDataS(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButSearch.Click
+    Private Sub ButSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButSearch.Click
         LoadData()
     End Sub
 
@@ -149,13 +148,13 @@ Public Class FrmEditNumbers
 
     Private Sub ChangeBackcolor()
         Try
-            Dim Answer As String
+            Dim mobileNumber As String
             For Each dgr As DataGridViewRow In Me.DataGridView1.Rows
-                Answer = CStr(dgr.Cells(Me.ColMobile.Name).Value)
+                mobileNumber = CStr(dgr.Cells(Me.ColMobile.Name).Value)
                 ' An empty result after FilterNumbers marks the row red as an invalid mobile
                 ' number.
-                Mobile.FilterNumbers(Answer, False)
-                If Answer = String.Empty Then
+                Mobile.FilterNumbers(mobileNumber, False)
+                If mobileNumber = String.Empty Then
                     Me.DataGridView1.Rows(dgr.Index).DefaultCellStyle.BackColor = Drawing.Color.Red
                 Else
                     Me.DataGridView1.Rows(dgr.Index).DefaultCellStyle.BackColor = Drawing.Color.White
@@ -167,11 +166,11 @@ Public Class FrmEditNumbers
 
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
         Try
-            Dim Answer As String
+            Dim mobileNumber As String
             Dim dgr As DataGridViewRow = Me.DataGridView1.Rows(e.RowIndex)
-            Answer = CStr(dgr.Cells(Me.ColMobile.Name).Value)
-            Mobile.FilterNumbers(Answer, False)
-            If Answer = String.Empty Then
+            mobileNumber = CStr(dgr.Cells(Me.ColMobile.Name).Value)
+            Mobile.FilterNumbers(mobileNumber, False)
+            If mobileNumber = String.Empty Then
                 dgr.DefaultCellStyle.BackColor = Drawing.Color.Red
                 dgr.Cells(Me.ColEdited.Name).Value = "1"
             Else
@@ -189,9 +188,9 @@ Public Class FrmEditNumbers
     End Sub
 
     Private Sub PicEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PicEdit.Click
-        UploadInfos()
+        SaveEditedMobiles()
     End Sub
-    Private Sub UploadInfos()
+    Private Sub SaveEditedMobiles()
         Try
             Dim updated As Boolean = False
             For Each item As DataGridViewRow In Me.DataGridView1.Rows
@@ -244,8 +243,8 @@ Public Class FrmEditNumbers
         Me.Panel1.Enabled = False
         ' Runs on a worker thread, so every control update inside goes through the Invoke helpers
         ' below. A row that fails ends the sync, and its error is shown.
-        Dim NowFasel As Threading.Tasks.Task = Threading.Tasks.Task.Factory.StartNew(AddressOf GetInfoFromVZZ)
-        NowFasel.ContinueWith(Sub(t)
+        Dim syncTask As Threading.Tasks.Task = Threading.Tasks.Task.Factory.StartNew(AddressOf SyncWithPanel)
+        syncTask.ContinueWith(Sub(t)
                                   FinishedPercent()
                                   MsgBox(t.Exception.InnerException.Message, MsgBoxStyle.Critical, String.Empty)
                               End Sub, Threading.Tasks.TaskContinuationOptions.OnlyOnFaulted)
@@ -255,41 +254,39 @@ Public Class FrmEditNumbers
     ''' contact to it. Rows without a number are still counted and coloured, so progress covers
     ''' every row.
     ''' </summary>
-    Private Sub GetInfoFromVZZ()
-        Dim SAREID As Integer
-        Dim LiInsertedGroups As New List(Of NumberRecord)
+    Private Sub SyncWithPanel()
+        Dim subGroupId As Integer
         For Each dgr As DataGridViewRow In Me.DataGridView1.Rows
-            Dim st_Capt As String = String.Empty, str_notic As String = String.Empty
+            Dim contactName As String = String.Empty, mobileNumber As String = String.Empty
             Try
-                st_Capt = dgr.Cells(Me.ColstName.Name).Value
+                contactName = dgr.Cells(Me.ColstName.Name).Value
             Catch : End Try
             Try
-                str_notic = dgr.Cells(Me.ColMobile.Name).Value
+                mobileNumber = dgr.Cells(Me.ColMobile.Name).Value
             Catch : End Try
-            If str_notic = String.Empty Then
+            If mobileNumber = String.Empty Then
                 IncPercent()
                 ColoringRow(dgr.Index)
                 Continue For
             Else
-                Dim safid As String = dgr.Cells(Me.ColumnSafNAme.Name).Value.ToString
-                Dim fzName As String = dgr.Cells(Me.ColumnFasel.Name).Value.ToString
-                Dim ss As Integer
+                Dim mainGroupName As String = dgr.Cells(Me.ColumnSafNAme.Name).Value.ToString
+                Dim subGroupName As String = dgr.Cells(Me.ColumnFasel.Name).Value.ToString
+                Dim mainGroupId As Integer
 
-                Dim str_insert As String = Groups.InsertMainGroup(safid, "گروه کاربران")
-                Dim Sx As IO.StringReader = New IO.StringReader(str_insert)
-                Dim dsss As DataSet = New DataSet
-                dsss.ReadXml(Sx)
+                Dim answer As String = Groups.InsertMainGroup(mainGroupName, "گروه کاربران")
+                Dim reader As IO.StringReader = New IO.StringReader(answer)
+                Dim result As DataSet = New DataSet
+                result.ReadXml(reader)
                 ' Each group call returns XML. The new group id is read from the third column of
                 ' its first row, and the sub group and the contact are created under that id.
-                ss = dsss.Tables(0).Rows.Item(0).Item(2).ToString
-                ''Insert FZ
-                str_insert = Groups.InsertSubGroup(ss, fzName, "گروه کاربران")
-                Sx = New IO.StringReader(str_insert)
-                dsss = New DataSet
-                dsss.ReadXml(Sx)
-                SAREID = dsss.Tables(0).Rows.Item(0).Item(2).ToString
+                mainGroupId = result.Tables(0).Rows.Item(0).Item(2).ToString
+                answer = Groups.InsertSubGroup(mainGroupId, subGroupName, "گروه کاربران")
+                reader = New IO.StringReader(answer)
+                result = New DataSet
+                result.ReadXml(reader)
+                subGroupId = result.Tables(0).Rows.Item(0).Item(2).ToString
 
-                str_insert = Contacts.Insert(SAREID.ToString, str_notic, "مخاطبین بدون عضویت", st_Capt)
+                answer = Contacts.Insert(subGroupId.ToString, mobileNumber, "مخاطبین بدون عضویت", contactName)
                 IncPercent()
                 ColoringRow(dgr.Index)
             End If
@@ -347,7 +344,7 @@ Public Class FrmEditNumbers
 #End Region
 
 #Region "------------------------------ Close -------------------------------------"
-    Private Sub CloseMefrom(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
+    Private Sub PictureBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
         Me.Close()
     End Sub
 #End Region
