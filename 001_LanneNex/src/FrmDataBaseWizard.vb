@@ -8,7 +8,7 @@ Public Class FrmDataBaseWizard
         Me.Close()
     End Sub
 
-    Private Sub ClearSelection(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmDataBaseWizard_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         GenderComboBox.Text = String.Empty
         PathTextBox.Text = AppSettings.NewDatabaseAddress
         StatusLabel.Text = "فایل در حال ساخت" + AppSettings.DatabaseName
@@ -29,8 +29,7 @@ Public Class FrmDataBaseWizard
 
                     End Try
                     Database2.DatabasePath = Address
-                    Database2.DatabasePath = Address
-                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", Address)
+                    Database2.ConnectionString = String.Format(Database2.JetConnectionFormat, Address)
                     Database2.DbConn.ConnectionString = Database2.ConnectionString
                 End If
 
@@ -44,8 +43,6 @@ Public Class FrmDataBaseWizard
             CmdMarh = New OleDbCommand(SqlPr, Database2.DbConn)
             AppSettings.R_Marhalah = CShort(Val(CmdMarh.ExecuteScalar & String.Empty))
             CmdMarh.Dispose()
-
-            CmdMarh = Nothing
 
             If Val(AppSettings.R_Marhalah) < 0 Then
                 SofoofComboBox.SelectedIndex = 0
@@ -63,7 +60,7 @@ Public Class FrmDataBaseWizard
 
                     Database2.SetConnectionState(ConnectionState.Closed)
                     Database2.DatabasePath = oldfilename
-                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", oldfilename)
+                    Database2.ConnectionString = String.Format(Database2.JetConnectionFormat, oldfilename)
                     Database2.DbConn.ConnectionString = Database2.ConnectionString
                 End If
             Catch ex As Exception
@@ -79,7 +76,6 @@ Public Class FrmDataBaseWizard
         Dim newDbAddress As String = PathTextBox.Text.Trim
 
         Try
-            Dim DbFromName As String = Database2.DatabasePath
             Try
                 If newDbAddress <> String.Empty Then
 
@@ -89,8 +85,7 @@ Public Class FrmDataBaseWizard
 
                     End Try
                     Database2.DatabasePath = newDbAddress
-                    Database2.DatabasePath = newDbAddress
-                    Database2.ConnectionString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Persist Security Info=True", newDbAddress)
+                    Database2.ConnectionString = String.Format(Database2.JetConnectionFormat, newDbAddress)
                     Database2.DbConn.ConnectionString = Database2.ConnectionString
                 End If
 
@@ -110,17 +105,16 @@ Public Class FrmDataBaseWizard
                 Exit Sub
             End If
 
-            Dim FileName As String = GenderComboBox.Text
+            Dim databaseName As String = GenderComboBox.Text
             Database2.SetTargetConnectionState(ConnectionState.Open)
 
 
-            Dim cmd As OleDbCommand = New OleDbCommand(String.Format(CopyDatabase, FileName), Database2.DbConnTarget)
+            Dim cmd As OleDbCommand = New OleDbCommand(String.Format(CopyDatabase, databaseName), Database2.DbConnTarget)
             cmd.ExecuteNonQuery()
             cmd.Dispose()
-            cmd = Nothing
             Dim cmd2 As New OleDbCommand(String.Format(UpdateSenter, newDbAddress), Database2.DbConnTarget)
             cmd2.ExecuteNonQuery()
-            AppSettings.DatabaseName = FileName
+            AppSettings.DatabaseName = databaseName
             AppSettings.NewDatabaseAddress = newDbAddress
             Database2.DatabasePath = newDbAddress
             SettingsProvider.GetSettings().R_Marhalah = SofoofComboBox.SelectedIndex
@@ -140,13 +134,13 @@ Public Class FrmDataBaseWizard
 
 
         Try
-            Dim dirinfo As System.IO.FileInfo = New System.IO.FileInfo(newDbAddress)
+            Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(newDbAddress)
             Dim sid As System.Security.Principal.SecurityIdentifier = System.Security.Principal.WindowsIdentity.GetCurrent().User
-            Dim dirsecurity As System.Security.AccessControl.FileSecurity = dirinfo.GetAccessControl
-            Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
+            Dim fileSecurity As System.Security.AccessControl.FileSecurity = fileInfo.GetAccessControl
+            Dim accessRule As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
             Dim result As Boolean
-            dirsecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessul, result)
-            dirinfo.SetAccessControl(dirsecurity)
+            fileSecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessRule, result)
+            fileInfo.SetAccessControl(fileSecurity)
         Catch ex As Exception
 
         End Try
@@ -164,13 +158,13 @@ Public Class FrmDataBaseWizard
 
         Try
 
-            Dim DirInfo As System.IO.FileInfo = New System.IO.FileInfo(FileName)
+            Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(FileName)
             Dim sid As System.Security.Principal.SecurityIdentifier = System.Security.Principal.WindowsIdentity.GetCurrent().User
-            Dim dirsecurity As System.Security.AccessControl.FileSecurity = DirInfo.GetAccessControl
-            Dim accessul As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
+            Dim fileSecurity As System.Security.AccessControl.FileSecurity = fileInfo.GetAccessControl
+            Dim accessRule As System.Security.AccessControl.AccessRule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
             Dim result As Boolean
-            dirsecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessul, result)
-            DirInfo.SetAccessControl(dirsecurity)
+            fileSecurity.ModifyAccessRule(System.Security.AccessControl.AccessControlModification.Add, accessRule, result)
+            fileInfo.SetAccessControl(fileSecurity)
 
         Catch ex As Exception
 
