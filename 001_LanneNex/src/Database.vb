@@ -108,9 +108,7 @@ trimstart:
 
         _adapter.Fill(_dataSet, StringDecoder.GetString(-1265115321))
 
-        Dim dt As New DataTable
-        dt = _dataSet.Tables(StringDecoder.GetString(-1265115321))
-        Return dt
+        Return _dataSet.Tables(StringDecoder.GetString(-1265115321))
     End Function
 
     Public Function LoadTableFromFilter(ByVal filter As String) As DataTable
@@ -124,8 +122,6 @@ trimstart:
 
         _adapter.Fill(_dataSet, StringDecoder.GetString(-1265115321))
 
-        Dim dt As New DataTable
-        dt = _dataSet.Tables(StringDecoder.GetString(-1265115321))
-        Return dt
+        Return _dataSet.Tables(StringDecoder.GetString(-1265115321))
     End Function
 End Module

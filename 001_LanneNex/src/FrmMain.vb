@@ -28,7 +28,6 @@ Public Class FrmMain
             ' and is swallowed below, leaving NumberOfRecords unchanged.
             Dim res As Short = cmd.ExecuteScalar
             cmd.Dispose()
-            cmd = Nothing
             AppSettings.NumberOfRecords = res
         Catch ex As Exception
 
@@ -36,8 +35,8 @@ Public Class FrmMain
     End Sub
 
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim objActiveMainForm As New BackgroundPainter
-        objActiveMainForm.SetActiveForm(Me, BackgroundImage)
+        Dim painter As New BackgroundPainter
+        painter.SetActiveForm(Me, BackgroundImage)
         Try
             UserNameLabel.Text = "نوع برنامه: " & AppSettings.AppVersion
             Dim shamsi As New PersianCalendar

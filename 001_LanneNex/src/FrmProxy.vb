@@ -44,7 +44,6 @@ Public Class FrmProxy
         Catch ex As Exception
 
         End Try
-        MySettings = Nothing
         MsgBox("عملیات با موفقیت انجام شد", MsgBoxStyle.OkOnly, String.Empty)
 
     End Sub

@@ -32,7 +32,7 @@ Partial Public NotInheritable Class SqlCeDataAccess
 
     Public Function DeleteByKey(ByVal key As String) As OperationResult
         Try
-            Dim result As OperationResult = FillData(StringDecoder.GetString(-1265113380), StringDecoder.GetString(-1265113364), key, 0, String.Empty, StringDecoder.GetString(-1265113358))
+            Dim result As OperationResult = CheckRepeated(StringDecoder.GetString(-1265113380), StringDecoder.GetString(-1265113364), key, 0, String.Empty, StringDecoder.GetString(-1265113358))
             If result = OperationResult.RepeatIt Then
                 Return OperationResult.RepeatIt
             End If
@@ -56,7 +56,7 @@ Partial Public NotInheritable Class SqlCeDataAccess
 
     Public Function DeleteByKeyAndNumber(ByVal key As String, ByVal number As Integer) As OperationResult
         Try
-            Dim result As OperationResult = FillData(StringDecoder.GetString(-1265113380), StringDecoder.GetString(-1265113364), key, number, String.Empty, StringDecoder.GetString(-1265113358))
+            Dim result As OperationResult = CheckRepeated(StringDecoder.GetString(-1265113380), StringDecoder.GetString(-1265113364), key, number, String.Empty, StringDecoder.GetString(-1265113358))
             If result = OperationResult.RepeatIt Then
                 Return OperationResult.RepeatIt
             End If
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class SqlCeDataAccess
     Public Function UpdateNumberForKey(ByVal key As String, ByVal number As Integer) As OperationResult
         Try
 
-            Dim result As OperationResult = FillData(StringDecoder.GetString(-1265114680), StringDecoder.GetString(-1265114713), key, number, StringDecoder.GetString(-1265114657), StringDecoder.GetString(-1265114647))
+            Dim result As OperationResult = CheckRepeated(StringDecoder.GetString(-1265114680), StringDecoder.GetString(-1265114713), key, number, StringDecoder.GetString(-1265114657), StringDecoder.GetString(-1265114647))
             If result = OperationResult.RepeatIt Then
                 Return OperationResult.RepeatIt
             End If
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class SqlCeDataAccess
 
     '----------------------------------------------------------------------------------------------------------------------------------------------------
 
-    Private Function FillData(ByVal tablename As String, ByVal columnName As String, ByVal value As String, ByVal param As Integer, ByVal exColumn As String, ByVal str As String) As OperationResult
+    Private Function CheckRepeated(ByVal tablename As String, ByVal columnName As String, ByVal value As String, ByVal param As Integer, ByVal exColumn As String, ByVal str As String) As OperationResult
         Try
             Dim rdr As SqlCeDataReader
 
@@ -284,7 +284,6 @@ Partial Public NotInheritable Class SqlCeDataAccess
             End If
         End If
 
-        dv = New DataView
         dv = FetchThirdTable().DefaultView
 
         dv.RowFilter = strFilter
