@@ -203,7 +203,7 @@ Friend NotInheritable Class NumericEditingControl
         e.Handled = Not (IsNumeric(e.KeyChar) Or (e.KeyChar = ".") And _
                         ((InStr(sender.Text, ".")) = 0))
         ' Backspace is always allowed, even though the rule above would reject it.
-        If e.KeyChar = Chr(8) Then e.Handled = False
+        If e.KeyChar = ControlChars.Back Then e.Handled = False
     End Sub
 
 End Class
