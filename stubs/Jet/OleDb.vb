@@ -116,7 +116,7 @@ Namespace Global.System.Data.OleDb
         End Property
 
         ' Like Jet's, fails on a missing file or one that is not a (SQLite) database.
-        Public Sub Open()
+        Public Overridable Sub Open()
             If Db IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
             If Not s_registered Then SqliteFunction.RegisterFunction(GetType(JetInt)) : s_registered = True
             Dim path As String = DataSourcePath(ConnectionString)

@@ -6,28 +6,13 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.SqlServerCe
 
+    ' The Jet connection's state and closing; only opening differs: a missing file is created.
     Public Class SqlCeConnection
-        Public Property ConnectionString As String
-        Friend Db As SqliteConnection
+        Inherits OleDbConnection
 
-        Public Sub New(Optional connectionString As String = "")
-            Me.ConnectionString = connectionString
-        End Sub
-
-        Public ReadOnly Property State As ConnectionState
-            Get
-                Return If(Db Is Nothing, ConnectionState.Closed, ConnectionState.Open)
-            End Get
-        End Property
-
-        Public Sub Open()
+        Public Overrides Sub Open()
             If Db IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
             Db = SqliteBridge.Connect(ConnectionString, False)
-        End Sub
-
-        Public Sub Close()
-            If Db IsNot Nothing Then Db.Dispose()
-            Db = Nothing
         End Sub
     End Class
 
